@@ -455,7 +455,11 @@ Module DxfConv
 
     End Class
 
-    Private Structure getarcData
+    ''' <summary>
+    ''' An arc as getArc and cir_3Point return it. bu is its bulge and va its turning direction (0
+    ''' counterclockwise, 1 clockwise).
+    ''' </summary>
+    Public Structure threePntData
         Public cx As Double
         Public cy As Double
         Public sa As Double
@@ -466,6 +470,8 @@ Module DxfConv
         Public ci As Double
         Public le As Double
         Public an As Double
+        Public bu As Double
+        Public va As Double
     End Structure
 
 End Module

@@ -289,7 +289,7 @@ Public Class Form2
 	''' grey. Any other index matches no Case and returns the default Color (Color.Empty). RGB
 	''' builds a 0x00BBGGRR value, which FromOle reads back as R, G, B.
 	''' </summary>
-	Private Function showBack(ByVal colorNum As Short) As System.Drawing.Color
+	Friend Shared Function showBack(ByVal colorNum As Short) As System.Drawing.Color
 		Select Case colorNum
 			Case 0
                 showBack = System.Drawing.ColorTranslator.FromOle(RGB(255, 255, 255)) '白
@@ -403,6 +403,12 @@ Public Class Form2
 	End Sub
 	
 	Private Sub PictureBox15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox15.Click
+		picFlg = 8
+		
+		PictureBox17.Visible = True
+		PictureBox17.Location = New System.Drawing.Point(56, 112)
+		PictureBox7.Visible = False
+		Timer1.Enabled = True
 	End Sub
 	
 	''' <summary>

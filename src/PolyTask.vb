@@ -186,7 +186,7 @@ Module PolyTask
             ' is True, every later polyline is converted by changeElement1.
             Static oneMore As Object = False
             Dim speedMode As Boolean
-            Dim GFO As fileOperate.clsFileOperate
+            Dim GFO As modFile.clsFiler
 
             filecol = filecol + 1
             convInfo.ra = 0.3
@@ -227,7 +227,7 @@ Module PolyTask
                             If oneMore = False And wpolCont.ef = True Then
                                 makeElement()
                                 Call getElement2()
-                                GFO = New fileOperate.clsFileOperate
+                                GFO = New modFile.clsFiler
                                 Kukei()
                                 Call writePolyline()
                                 ReDim polyElement(3000)

@@ -13,10 +13,13 @@ Module modFile
         Dim xs As Single
         Dim ys As Single
         Dim rs As Long
+        Dim fg As Boolean
+        Dim al As Single
 
     End Structure
 
-    Public fileCounter As Integer
+    Public fileCnt As Integer
+    Public fileExpress() As fileElms
 
     Public Class clsFiler
         ''' <summary>
@@ -342,6 +345,8 @@ Module modFile
                                         tmpfileexp.xs = fileExpress(i - 1).xs
                                         tmpfileexp.ys = fileExpress(i - 1).ys
                                         tmpfileexp.rs = fileExpress(i - 1).rs
+                                        tmpfileexp.fg = fileExpress(i - 1).fg
+                                        tmpfileexp.al = fileExpress(i - 1).al
                                         fileExpress(i - 1).fp = fileExpress(i).fp
                                         fileExpress(i - 1).fn = fileExpress(i).fn
                                         fileExpress(i - 1).ct = fileExpress(i).ct
@@ -349,6 +354,8 @@ Module modFile
                                         fileExpress(i - 1).xs = fileExpress(i).xs
                                         fileExpress(i - 1).ys = fileExpress(i).ys
                                         fileExpress(i - 1).rs = fileExpress(i).rs
+                                        fileExpress(i - 1).fg = fileExpress(i).fg
+                                        fileExpress(i - 1).al = fileExpress(i).al
                                         fileExpress(i).fp = tmpfileexp.fp
                                         fileExpress(i).fn = tmpfileexp.fn
                                         fileExpress(i).ct = tmpfileexp.ct
@@ -356,6 +363,8 @@ Module modFile
                                         fileExpress(i).xs = tmpfileexp.xs
                                         fileExpress(i).ys = tmpfileexp.ys
                                         fileExpress(i).rs = tmpfileexp.rs
+                                        fileExpress(i).fg = tmpfileexp.fg
+                                        fileExpress(i).al = tmpfileexp.al
                                     End If
                                 Case False
                                     If fileExpress(i - 1).rs > fileExpress(i).rs Then
@@ -366,6 +375,8 @@ Module modFile
                                         tmpfileexp.xs = fileExpress(i - 1).xs
                                         tmpfileexp.ys = fileExpress(i - 1).ys
                                         tmpfileexp.rs = fileExpress(i - 1).rs
+                                        tmpfileexp.fg = fileExpress(i - 1).fg
+                                        tmpfileexp.al = fileExpress(i - 1).al
                                         fileExpress(i - 1).fp = fileExpress(i).fp
                                         fileExpress(i - 1).fn = fileExpress(i).fn
                                         fileExpress(i - 1).ct = fileExpress(i).ct
@@ -373,6 +384,8 @@ Module modFile
                                         fileExpress(i - 1).xs = fileExpress(i).xs
                                         fileExpress(i - 1).ys = fileExpress(i).ys
                                         fileExpress(i - 1).rs = fileExpress(i).rs
+                                        fileExpress(i - 1).fg = fileExpress(i).fg
+                                        fileExpress(i - 1).al = fileExpress(i).al
                                         fileExpress(i).fp = tmpfileexp.fp
                                         fileExpress(i).fn = tmpfileexp.fn
                                         fileExpress(i).ct = tmpfileexp.ct
@@ -380,6 +393,8 @@ Module modFile
                                         fileExpress(i).xs = tmpfileexp.xs
                                         fileExpress(i).ys = tmpfileexp.ys
                                         fileExpress(i).rs = tmpfileexp.rs
+                                        fileExpress(i).fg = tmpfileexp.fg
+                                        fileExpress(i).al = tmpfileexp.al
                                     End If
                             End Select
                         Case True
@@ -395,6 +410,8 @@ Module modFile
                                         tmpfileexp.xs = fileExpress(i - 1).xs
                                         tmpfileexp.ys = fileExpress(i - 1).ys
                                         tmpfileexp.rs = fileExpress(i - 1).rs
+                                        tmpfileexp.fg = fileExpress(i - 1).fg
+                                        tmpfileexp.al = fileExpress(i - 1).al
                                         fileExpress(i - 1).fp = fileExpress(i).fp
                                         fileExpress(i - 1).fn = fileExpress(i).fn
                                         fileExpress(i - 1).ct = fileExpress(i).ct
@@ -402,6 +419,8 @@ Module modFile
                                         fileExpress(i - 1).xs = fileExpress(i).xs
                                         fileExpress(i - 1).ys = fileExpress(i).ys
                                         fileExpress(i - 1).rs = fileExpress(i).rs
+                                        fileExpress(i - 1).fg = fileExpress(i).fg
+                                        fileExpress(i - 1).al = fileExpress(i).al
                                         fileExpress(i).fp = tmpfileexp.fp
                                         fileExpress(i).fn = tmpfileexp.fn
                                         fileExpress(i).ct = tmpfileexp.ct
@@ -409,6 +428,8 @@ Module modFile
                                         fileExpress(i).xs = tmpfileexp.xs
                                         fileExpress(i).ys = tmpfileexp.ys
                                         fileExpress(i).rs = tmpfileexp.rs
+                                        fileExpress(i).fg = tmpfileexp.fg
+                                        fileExpress(i).al = tmpfileexp.al
                                     End If
                                 Case True
                                     If DateDiff("s", fileExpress(i).wt, fileExpress(i - 1).wt) < 0 Then
@@ -419,6 +440,8 @@ Module modFile
                                         tmpfileexp.xs = fileExpress(i - 1).xs
                                         tmpfileexp.ys = fileExpress(i - 1).ys
                                         tmpfileexp.rs = fileExpress(i - 1).rs
+                                        tmpfileexp.fg = fileExpress(i - 1).fg
+                                        tmpfileexp.al = fileExpress(i - 1).al
                                         fileExpress(i - 1).fp = fileExpress(i).fp
                                         fileExpress(i - 1).fn = fileExpress(i).fn
                                         fileExpress(i - 1).ct = fileExpress(i).ct
@@ -426,6 +449,8 @@ Module modFile
                                         fileExpress(i - 1).xs = fileExpress(i).xs
                                         fileExpress(i - 1).ys = fileExpress(i).ys
                                         fileExpress(i - 1).rs = fileExpress(i).rs
+                                        fileExpress(i - 1).fg = fileExpress(i).fg
+                                        fileExpress(i - 1).al = fileExpress(i).al
                                         fileExpress(i).fp = tmpfileexp.fp
                                         fileExpress(i).fn = tmpfileexp.fn
                                         fileExpress(i).ct = tmpfileexp.ct
@@ -433,6 +458,8 @@ Module modFile
                                         fileExpress(i).xs = tmpfileexp.xs
                                         fileExpress(i).ys = tmpfileexp.ys
                                         fileExpress(i).rs = tmpfileexp.rs
+                                        fileExpress(i).fg = tmpfileexp.fg
+                                        fileExpress(i).al = tmpfileexp.al
                                     End If
                             End Select
                     End Select
