@@ -221,8 +221,8 @@ Module DxfConv
 
             '中点座標
             Dim midAng As Double
-            midAng = (getArc.sa + (getArc.ea - getArc.sa) / 2) * PI / 180
-            If midAng < 0 Then midAng = PI * 2 - midAng
+            midAng = (getArc.sa + (getArc.ea - getArc.sa) / 2)
+            If midAng < 0 Then midAng = PI * 2 + midAng
             If midAng > PI * 2 Then midAng -= PI * 2
             ' Each branch folds the angle into the first quadrant and applies the signs of that
             ' quadrant.

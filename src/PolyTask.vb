@@ -219,6 +219,7 @@ Module PolyTask
                         Do
                             wpolCont = readVertex(filecol)
                             filecol = wpolCont.lc
+                            If wpolCont.bf Then oneMore = wpolCont.bf
                             If Not wpolCont.ef = True Then
                                 wpolCont = readVertex(filecol)
                                 filecol = wpolCont.lc
@@ -243,11 +244,14 @@ Module PolyTask
                                 Return filecol
                             ElseIf wpolCont.ef = True Then
                                 changeElement1()
+                                ' changeElement1 counts outElement in cnt, and addElm reads outCnt.
+                                outCnt = cnt
                                 Call writePolyline()
                                 ReDim polyElement(3000)
                                 ReDim outElement(3000)
                                 vercnt = 0
                                 cnt = 0
+                                outCnt = 0
                                 polyInfo.cl = False
                                 Return filecol
                             End If
@@ -596,7 +600,7 @@ Module PolyTask
                     stock1 = sbCcnt
                 End If
                 For ccnt = sbCcnt + 1 To cnt - 1
-                    If transElement(stock1).fi = 1 Then
+                    If transElement(stock1).fi = 2 Then
                         subc = Cal.LenghtL(transElement(stock1).cx, transElement(stock1).cy, transElement(ccnt).cx, transElement(ccnt).cy)
                         If transElement(ccnt).ra < transElement(stock1).ra * (1 + indefiner) And _
                         transElement(ccnt).ra > transElement(stock1).ra * (1 - indefiner) And _
@@ -1182,7 +1186,7 @@ Module PolyTask
                     dxfElem(ec).ea = outElement(ccnt).ea
                     dxfElem(ec).ra = outElement(ccnt).ra
                     dxfElem(ec).bu = outElement(ccnt).bu
-                    dxfElem(ec).ci = outElement(ccnt).ra * 2 * 3.141592653589 * (outElement(ccnt).ea - outElement(ccnt).sa) / (2 * 3.141592653589)
+                    dxfElem(ec).le = outElement(ccnt).ra * 2 * 3.141592653589 * (outElement(ccnt).ea - outElement(ccnt).sa) / (2 * 3.141592653589)
 
                     midPointWk = CC.getmidPoint(outElement(ccnt).cx, outElement(ccnt).cy, outElement(ccnt).ra, outElement(ccnt).sa, outElement(ccnt).ea)
                     dxfElem(ec).mx = midPointWk.X

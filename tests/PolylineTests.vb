@@ -1,0 +1,90 @@
+Public Class PolylineTests
+    ''' <summary>
+    ''' A POLYLINE entity and its vertices, given as x, y pairs.
+    ''' </summary>
+    Private Function polyline(ByVal vertices As Double(), Optional ByVal firstBulge As String = "") As String()
+        Dim entities As New List(Of String) From {"POLYLINE 8 0 66 1 70 0"}
+        For i As Integer = 0 To vertices.Length - 1 Step 2
+            entities.Add("VERTEX 8 0 10 " & Str(vertices(i)).Trim() & " 20 " & Str(vertices(i + 1)).Trim() & If(i = 0, firstBulge, ""))
+        Next
+        entities.Add("SEQEND 8 0")
+        Return entities.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Vertices on the circle of centre (10, 20) and radius 50, every 30 degrees from first to last.
+    ''' </summary>
+    Private Function onCircle(ByVal first As Integer, ByVal last As Integer) As Double()
+        Dim vertices As New List(Of Double)
+        For angle As Integer = first To last Step If(last > first, 30, -30)
+            vertices.Add(10 + 50 * Math.Cos(angle * Math.PI / 180))
+            vertices.Add(20 + 50 * Math.Sin(angle * Math.PI / 180))
+        Next
+        Return vertices.ToArray()
+    End Function
+
+    Private Function read(ByVal smoothing As Boolean, ByVal entities As String()) As readData
+        SaveSetting("DXF_Retriever", "output", "smorthing", CStr(smoothing))
+        Return (New mainRead.clsMainRead).readDxf_new(writeDxf(newFolder(), "p.dxf", entities))
+    End Function
+
+    <Fact>
+    Sub SmoothingFitsArcsToVerticesOnACircle()
+        read(True, polyline(onCircle(0, 180)))
+        Assert.Equal(1, ec)
+        Assert.Equal(2, dxfElem(0).fi)
+        Assert.Equal(10, dxfElem(0).cx, 6)
+        Assert.Equal(20, dxfElem(0).cy, 6)
+        Assert.Equal(50, dxfElem(0).ra, 6)
+        Assert.Equal(0, dxfElem(0).sa, 6)
+        Assert.Equal(Math.PI, dxfElem(0).ea, 6)
+        Assert.Equal(50 * Math.PI, dxfElem(0).le, 4)
+    End Sub
+
+    <Fact>
+    Sub SmoothingFitsAClockwiseRunToTheSameArc()
+        read(True, polyline(onCircle(180, 0)))
+        Assert.Equal(1, ec)
+        Assert.Equal(10, dxfElem(0).cx, 6)
+        Assert.Equal(20, dxfElem(0).cy, 6)
+        Assert.Equal(50, dxfElem(0).ra, 6)
+        Assert.Equal(0, dxfElem(0).sa, 6)
+        Assert.Equal(Math.PI, dxfElem(0).ea, 6)
+    End Sub
+
+    <Fact>
+    Sub WithoutSmoothingVerticesAreJoinedByLines()
+        read(False, polyline(onCircle(0, 180)))
+        Assert.Equal(6, ec)
+        For k As Integer = 0 To ec - 1
+            Assert.Equal(1, dxfElem(k).fi)
+        Next
+        Assert.Equal(60, dxfElem(0).sx, 6)
+        Assert.Equal(-40, dxfElem(5).ex, 6)
+    End Sub
+
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Sub ABulgeGivesThatArc(ByVal smoothing As Boolean)
+        ' Bulge 1 from (5, 0) to (25, 0) is the lower half of the circle of centre (15, 0).
+        read(smoothing, polyline({5, 0, 25, 0}, " 42 1"))
+        Assert.Equal(1, ec)
+        Assert.Equal(2, dxfElem(0).fi)
+        Assert.Equal(15, dxfElem(0).cx, 6)
+        Assert.Equal(0, dxfElem(0).cy, 6)
+        Assert.Equal(10, dxfElem(0).ra, 6)
+        Assert.Equal(-Math.PI, dxfElem(0).sa, 6)
+        Assert.Equal(0, dxfElem(0).ea, 6)
+    End Sub
+
+    <Fact>
+    Sub CollinearVerticesStayLines()
+        read(True, polyline({5, 5, 15, 15, 25, 25, 35, 35}))
+        Assert.Equal(3, ec)
+        For k As Integer = 0 To ec - 1
+            Assert.Equal(1, dxfElem(k).fi)
+        Next
+        Assert.Equal(30 * Math.Sqrt(2), dxfElem(0).le + dxfElem(1).le + dxfElem(2).le, 6)
+    End Sub
+End Class
