@@ -15,4 +15,42 @@ Public Class ReadTests
                      "10-3" & vbTab & "1" & vbCrLf & total & vbCrLf, result.co)
         Assert.Equal(total, result.ll, 3)
     End Sub
+
+    <Fact>
+    Sub ArcAnglesAcrossZeroAndAMissingEndAngle()
+        Dim folder As String = newFolder()
+        ' 300 to 60 degrees crosses 0, and an arc with no code 51 ends at a full turn.
+        Dim file As String = writeDxf(folder, "a.dxf",
+            "ARC 8 0 10 0 20 0 40 10 50 300 51 60",
+            "ARC 8 0 10 100 20 0 40 10 50 90")
+        Dim result As readData = (New mainRead.clsMainRead).readDxf_new(file)
+        Assert.Equal(-Pi / 3, dxfElem(0).sa, 9)
+        Assert.Equal(Pi / 3, dxfElem(0).ea, 9)
+        Assert.Equal(10 * 2 * Pi / 3, dxfElem(0).le, 6)
+        ' The span covers angle 0, so the box reaches the circle's right side.
+        Assert.Equal(10, dxfElem(0).tx, 6)
+        Assert.Equal(5, dxfElem(0).bx, 6)
+        Assert.Equal(2 * Pi, dxfElem(1).ea, 9)
+        Assert.Equal(10 * 3 * Pi / 2, dxfElem(1).le, 6)
+        Assert.Equal(CSng(10 * 2 * Pi / 3 + 10 * 3 * Pi / 2), result.ll, 3)
+    End Sub
+
+    <Fact>
+    Sub BoundingBoxAndFitToTheDrawingArea()
+        Dim folder As String = newFolder()
+        Dim cComp As New commonCalc.clsCommonCalc
+        picData.wi = 410
+        picData.hi = 210
+        ' 100 by 100 is taller than the area's shape, so the height decides the scale.
+        Call (New mainRead.clsMainRead).readDxf_new(writeDxf(folder, "tall.dxf",
+            "LINE 8 0 10 20 20 30 11 120 21 30", "CIRCLE 8 0 10 70 20 80 40 50"))
+        Dim box As limAeraElm = cComp.ruberCalc(0, ec - 1)
+        Assert.Equal({20.0, 30.0, 120.0, 130.0, 100.0, 100.0}, {box.ix, box.iy, box.ax, box.ay, box.rw, box.rh})
+        Assert.Equal({2.0F, 105.0F, -4.0F}, {picData.re, picData.mx, picData.my})
+        ' 300 by 100 is wider, so the width decides it.
+        Call (New mainRead.clsMainRead).readDxf_new(writeDxf(folder, "wide.dxf", "LINE 8 0 10 0 20 0 11 300 21 100"))
+        Assert.Equal(400 / 300, picData.re, 5)
+        Assert.Equal(4.0F, picData.mx)
+        Assert.Equal(-(210 - 100 * 400 / 300) / 2, picData.my, 4)
+    End Sub
 End Class
