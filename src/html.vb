@@ -49,7 +49,7 @@ Module html
             Else
                 fileSpec = "DXF_View"
             End If
-            intHtmlName = folderPath & fileSpec & numberTrim(CShort(vnum1), num3) & ".html"
+            intHtmlName = folderPath & fileSpec & numberTrim(CShort(vnum1 + 1), num3) & ".html"
             viewFlg = GetSetting("DXF_Retriever", "output", "viewmode", True)
             ' View pages are always built. Data pages are built only when the viewmode setting is
             ' on.
