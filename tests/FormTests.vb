@@ -114,11 +114,4 @@ Public Class FormTests
             Assert.Equal(Color.FromArgb(0, 0, 0).ToArgb(), settings.PictureBox15.BackColor.ToArgb())
         End Using
     End Sub
-
-    ''' <summary>
-    ''' Raises a control's event as a click of the user does.
-    ''' </summary>
-    Private Sub clickOn(ByVal box As Control, ByVal method As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
-    End Sub
 End Class

@@ -86,10 +86,10 @@ Public Class SearchFormTests
             ' The 300 by 225 box fits the drawing at 2.9 times from x 4, so the first line runs
             ' along y 185 from x 4 to 294.
             Dim shown As Image = form.PictureBox1.Image
-            clickOn(form.PictureBox1, New MouseEventArgs(MouseButtons.Left, 1, 150, 100, 0))
+            clickOn(form.PictureBox1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 150, 100, 0))
             Assert.False(dxfElem(0).sc Or dxfElem(1).sc)
             Assert.Same(shown, form.PictureBox1.Image)
-            clickOn(form.PictureBox1, New MouseEventArgs(MouseButtons.Left, 1, 150, 186, 0))
+            clickOn(form.PictureBox1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 150, 186, 0))
             Assert.True(dxfElem(0).sc)
             Assert.False(dxfElem(1).sc)
             Assert.NotSame(shown, form.PictureBox1.Image)
@@ -128,9 +128,5 @@ Public Class SearchFormTests
             Assert.Equal(0, cells)
             SaveSetting("DXF_Retriever", "graph", "kind", "0")
         End Using
-    End Sub
-
-    Private Sub clickOn(ByVal box As Control, ByVal e As MouseEventArgs)
-        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
     End Sub
 End Class

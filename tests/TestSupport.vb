@@ -28,6 +28,13 @@ Module TestSupport
     End Function
 
     ''' <summary>
+    ''' Raises a control's event through its On method, as a click of the user does.
+    ''' </summary>
+    Sub clickOn(ByVal box As Control, ByVal method As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
+    End Sub
+
+    ''' <summary>
     ''' Runs action, closing each message box that it opens, and returns their texts.
     ''' </summary>
     Function closeMessages(ByVal action As Action) As List(Of String)
