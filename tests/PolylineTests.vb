@@ -39,6 +39,12 @@ Public Class PolylineTests
         Assert.Equal(0, dxfElem(0).sa, 6)
         Assert.Equal(Math.PI, dxfElem(0).ea, 6)
         Assert.Equal(50 * Math.PI, dxfElem(0).le, 4)
+        ' Over an odd number of segments the arc passes through the middle segment's midpoint.
+        read(True, polyline(onCircle(0, 210)))
+        Assert.Equal(1, ec)
+        Assert.Equal(10, dxfElem(0).cx, 1)
+        Assert.Equal(20, dxfElem(0).cy, 1)
+        Assert.Equal(50, dxfElem(0).ra, 1)
     End Sub
 
     <Fact>
