@@ -273,8 +273,8 @@ Module PolyTask
             Dim wstorageVal As Double
             Dim someStr As String
             Dim wpoly As polCont
-            ' preX and preY are Static, so the first vertex of a polyline is also compared with
-            ' the last vertex of the previous one.
+            ' preX and preY are Static. The first vertex of a polyline (vercnt 0) is never taken
+            ' for a repeat, so only a vertex equal to the one before it in the same polyline is.
             Static preX As Double
             Static preY As Double
             Dim juplecntX As Integer = 0
@@ -295,7 +295,7 @@ Module PolyTask
                     ' The duplicate test depends on code 10 arriving before code 20 in each
                     ' vertex. juplecntX reaches 2 only when X matched first and Y then matches as
                     ' well.
-                    If preX = polyElement(vercnt).X Then
+                    If vercnt > 0 And preX = polyElement(vercnt).X Then
                         juplecntX = 1
                     End If
                     preX = polyElement(vercnt).X
@@ -776,7 +776,8 @@ Module PolyTask
             Dim halfCircum As Double
             Dim pointIndex() As pointInfo
             Dim oneVirtualArc As threePntData
-            If outCnt = 0 Then
+            ' A single element has no other element to join with.
+            If outCnt < 2 Then
                 Exit Sub
             Else
                 subcirc = SM.LenghtL(outElement(0).cx, outElement(0).cy, outElement(outCnt - 1).cx, outElement(outCnt - 1).cy)
@@ -1422,6 +1423,13 @@ Module PolyTask
             ' point. The radii of the merged elements only decide which elements join the run, not
             ' the fitted radius.
             threeVirtualWk = [conSt].cir_3Point(transElement(f_Point).sx, transElement(f_Point).sy, perXY(cony).x, perXY(cony).y, transElement(s_Point - 1).ex, transElement(s_Point - 1).ey)
+            ' A run that ends where it starts is the whole circle, through its start, its first
+            ' element's end and its middle point, from the start all the way round.
+            If transElement(f_Point).sx = transElement(s_Point - 1).ex And transElement(f_Point).sy = transElement(s_Point - 1).ey Then
+                threeVirtualWk = [conSt].cir_3Point(transElement(f_Point).sx, transElement(f_Point).sy, perXY(2).x, perXY(2).y, perXY(cony).x, perXY(cony).y)
+                threeVirtualWk.sa = Math.Atan2(transElement(f_Point).sy - threeVirtualWk.cy, transElement(f_Point).sx - threeVirtualWk.cx)
+                threeVirtualWk.ea = threeVirtualWk.sa + 2 * pi
+            End If
             outElement(outCnt).fi = 2
             outElement(outCnt).la = transElement(f_Point).la
             outElement(outCnt).va = 0

@@ -201,23 +201,23 @@ Module commonCalc
                 poleSutr(j).ex = False
             Next
             ' An axis extreme is a candidate only when the arc's angle range covers that
-            ' direction.
+            ' direction, also where sa lies below 0.
             If dxfElem(ec).sa < 0 And dxfElem(ec).ea >= 0 Then
                 poleSutr(0).ex = True
                 poleSutr(0).x = dxfElem(ec).cx + dxfElem(ec).ra
                 poleSutr(0).y = dxfElem(ec).cy
             End If
-            If dxfElem(ec).sa < pi / 2 And dxfElem(ec).ea >= pi / 2 Then
+            If dxfElem(ec).sa < pi / 2 And dxfElem(ec).ea >= pi / 2 Or dxfElem(ec).sa < -3 * pi / 2 And dxfElem(ec).ea >= -3 * pi / 2 Then
                 poleSutr(1).ex = True
                 poleSutr(1).x = dxfElem(ec).cx
                 poleSutr(1).y = dxfElem(ec).cy + dxfElem(ec).ra
             End If
-            If dxfElem(ec).sa < pi And dxfElem(ec).ea >= pi Then
+            If dxfElem(ec).sa < pi And dxfElem(ec).ea >= pi Or dxfElem(ec).sa < -pi And dxfElem(ec).ea >= -pi Then
                 poleSutr(2).ex = True
                 poleSutr(2).x = dxfElem(ec).cx - dxfElem(ec).ra
                 poleSutr(2).y = dxfElem(ec).cy
             End If
-            If dxfElem(ec).sa < 4.7123889803835 And dxfElem(ec).ea >= 4.7123889803835 Then
+            If dxfElem(ec).sa < 4.7123889803835 And dxfElem(ec).ea >= 4.7123889803835 Or dxfElem(ec).sa < -pi / 2 And dxfElem(ec).ea >= -pi / 2 Then
                 poleSutr(3).ex = True
                 poleSutr(3).x = dxfElem(ec).cx
                 poleSutr(3).y = dxfElem(ec).cy - dxfElem(ec).ra

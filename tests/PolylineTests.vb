@@ -2,8 +2,8 @@ Public Class PolylineTests
     ''' <summary>
     ''' A POLYLINE entity and its vertices, given as x, y pairs.
     ''' </summary>
-    Private Function polyline(ByVal vertices As Double(), Optional ByVal firstBulge As String = "") As String()
-        Dim entities As New List(Of String) From {"POLYLINE 8 0 66 1 70 0"}
+    Private Function polyline(ByVal vertices As Double(), Optional ByVal firstBulge As String = "", Optional ByVal flags As Integer = 0) As String()
+        Dim entities As New List(Of String) From {"POLYLINE 8 0 66 1 70 " & flags}
         For i As Integer = 0 To vertices.Length - 1 Step 2
             entities.Add("VERTEX 8 0 10 " & Str(vertices(i)).Trim() & " 20 " & Str(vertices(i + 1)).Trim() & If(i = 0, firstBulge, ""))
         Next
@@ -45,6 +45,34 @@ Public Class PolylineTests
         Assert.Equal(10, dxfElem(0).cx, 1)
         Assert.Equal(20, dxfElem(0).cy, 1)
         Assert.Equal(50, dxfElem(0).ra, 1)
+    End Sub
+
+    <Fact>
+    Sub SmoothingFitsAWholeCircleToAClosedRun()
+        ' Twelve vertices every 30 degrees, closed by code 70 = 1.
+        read(True, polyline(onCircle(0, 330), , 1))
+        Assert.Equal(1, ec)
+        Assert.Equal(10, dxfElem(0).cx, 6)
+        Assert.Equal(20, dxfElem(0).cy, 6)
+        Assert.Equal(50, dxfElem(0).ra, 6)
+        Assert.Equal(100 * Math.PI, dxfElem(0).le, 4)
+        Dim box As limAeraElm = (New commonCalc.clsCommonCalc).ruberCalc(0, ec - 1)
+        Assert.Equal({100.0, 100.0}, {box.rw, box.rh})
+    End Sub
+
+    <Fact>
+    Sub TheFirstVertexOfAPolylineIsNeverARepeat()
+        ' From the origin, bulge 1 to (20, 0) is the half circle of centre (10, 0) below the axis.
+        Dim result As readData = read(False, polyline({0, 0, 20, 0, 20, 30, 0, 30}, " 42 1").Concat({"LINE 8 0 10 0 20 0 11 0 21 30"}).ToArray())
+        Assert.Equal(4, ec)
+        Assert.Equal({10.0, 0.0, 10.0}, {dxfElem(0).cx, dxfElem(0).cy, dxfElem(0).ra})
+        Dim box As limAeraElm = (New commonCalc.clsCommonCalc).ruberCalc(0, ec - 1)
+        Assert.Equal({20.0, 40.0}, {box.rw, box.rh})
+        Assert.Equal(CSng(10 * Math.PI + 80), result.ll, 3)
+        ' The second polyline starts where the first one ended.
+        result = read(False, polyline({10, 10, 20, 10, 20, 20}).Concat(polyline({20, 20, 30, 20, 30, 30})).ToArray())
+        Assert.Equal(4, ec)
+        Assert.Equal(40, result.ll, 3)
     End Sub
 
     <Fact>
