@@ -9,6 +9,15 @@ Public Class Form4
     End Sub
 
     ''' <summary>
+    ''' Mono centres the form over its owner without keeping it on the screen, so it is moved back
+    ''' inside the working area.
+    ''' </summary>
+    Private Sub Form4_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        Dim area As Rectangle = Screen.GetWorkingArea(Me)
+        Me.Location = New Point(Math.Max(area.Left, Math.Min(Me.Left, area.Right - Me.Width)), Math.Max(area.Top, Math.Min(Me.Top, area.Bottom - Me.Height)))
+    End Sub
+
+    ''' <summary>
     ''' Makes one fileExpress entry for each .dxf file in folderIndex. Each file is read with a new
     ''' clsMainRead, since the summary arrays live in the instance.
     ''' </summary>

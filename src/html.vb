@@ -69,6 +69,8 @@ Module html
                     blackFlg = False
                 ElseIf ((num4 + 1) Mod (CShort(num1 * num2))) = 0 And fileExpress(intCnt).fg = True Then
                     If intCnt = fileCnt - 1 Then
+                        htmlOut = htmlOut + 1
+                        writeTD(intHtmlName, intCnt, blackFlg)
                         writeEnd(intHtmlName)
                         Exit For
                     End If

@@ -114,4 +114,14 @@ Public Class FormTests
             Assert.Equal(Color.FromArgb(0, 0, 0).ToArgb(), settings.PictureBox15.BackColor.ToArgb())
         End Using
     End Sub
+
+    <Fact>
+    Sub AboutBoxOpensFromTheMenuWithItsResources()
+        Dim folder As String = newFolder()
+        Using form As Form3 = mainForm("")
+            Dim image As Image = Nothing
+            whileOpen(Of Form7)(Sub() form.ソフト情報ToolStripMenuItem.PerformClick(), Sub(about) image = about.Image1.Image)
+            Assert.NotNull(image)
+        End Using
+    End Sub
 End Class

@@ -20,6 +20,19 @@ Public Class SearchFormTests
         Return form
     End Function
 
+    <Fact>
+    Sub OpensOnTheScreenOverTheFolderList()
+        Using list As New Form5 With {.StartPosition = FormStartPosition.Manual, .Location = Point.Empty}
+            folder = newFolder()
+            IO.File.WriteAllText(".\folder.dat", folder & vbTab & "A", Text.Encoding.GetEncoding(932))
+            list.Show()
+            list.ListView1.Items(0).Checked = True
+            Dim bounds As Rectangle
+            whileOpen(Of Form4)(Sub() list.Button1.PerformClick(), Sub(form) bounds = form.Bounds)
+            Assert.True(Screen.GetWorkingArea(bounds).Contains(bounds), bounds.ToString())
+        End Using
+    End Sub
+
     Private Function listed(ByVal form As Form4) As String
         Return String.Join(" ", form.ListView1.Items.Cast(Of ListViewItem)().Select(Function(item) If(item.Checked, "+", "-") & item.Text))
     End Function
@@ -128,5 +141,32 @@ Public Class SearchFormTests
             Assert.Equal(0, cells)
             SaveSetting("DXF_Retriever", "graph", "kind", "0")
         End Using
+    End Sub
+
+    <Fact>
+    Sub EveryCheckedFileHasItsCellWhenTheLastEndsAPage()
+        SaveSetting("DXF_Retriever", "output", "rowval", "1")
+        SaveSetting("DXF_Retriever", "output", "colval", "2")
+        Try
+            searchForm().Dispose()
+            writeDxf(folder, "plan5.dxf", "LINE 8 0 10 0 20 0 11 10 21 10")
+            Using form As New Form4
+                form.Show()
+                form.sortFiles(False, False)
+                Assert.Equal(4, form.makePages(True))
+                Dim page As String = IO.File.ReadAllText(IO.Path.Combine(folder, "DXF_Data00001.html"))
+                Assert.Contains("""plan2.dxf""", page)
+                Assert.Contains("""memo3.dxf""", page)
+                page = IO.File.ReadAllText(IO.Path.Combine(folder, "DXF_Data00002.html"))
+                Assert.Contains("""plan5.dxf""", page)
+                Assert.Contains("""plan10.dxf""", page)
+                Assert.False(IO.File.Exists(IO.Path.Combine(folder, "DXF_Data00003.html")))
+                Assert.Equal({"", IO.Path.Combine(folder, "DXF_Data00001.html"), IO.Path.Combine(folder, "DXF_Data00002.html")},
+                             IO.File.ReadAllText(IO.Path.Combine(folder, "Output", "datum.dat")).Split({vbCrLf}, StringSplitOptions.None))
+            End Using
+        Finally
+            SaveSetting("DXF_Retriever", "output", "rowval", "10")
+            SaveSetting("DXF_Retriever", "output", "colval", "10")
+        End Try
     End Sub
 End Class

@@ -35,6 +35,25 @@ Module TestSupport
     End Sub
 
     ''' <summary>
+    ''' Runs action, which opens a dialog of type T, hands the dialog to look once it is shown, and
+    ''' closes it.
+    ''' </summary>
+    Sub whileOpen(Of T As Form)(ByVal action As Action, ByVal look As Action(Of T))
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                For Each dialog As T In Application.OpenForms.OfType(Of T)().Where(Function(f) f.Visible).ToArray()
+                    timer.Stop()
+                    look(dialog)
+                    dialog.Close()
+                Next
+            End Sub
+        timer.Start()
+        action()
+        timer.Stop()
+    End Sub
+
+    ''' <summary>
     ''' Runs action, closing each message box that it opens, and returns their texts.
     ''' </summary>
     Function closeMessages(ByVal action As Action) As List(Of String)
