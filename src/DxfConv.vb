@@ -184,6 +184,12 @@ Module DxfConv
                         End If
                 End Select
             End If
+            ' A bulge beyond 1 spans more than a half circle, so its centre lies across the chord:
+            ' the other candidate, mirrored through the chord mid point.
+            If Math.Abs(polyMount) > 1 Then
+                centpointX = 2 * ct_2pntX - centpointX
+                centpointY = 2 * ct_2pntY - centpointY
+            End If
             ' When both end points coincide, no branch above matches and the centre stays at the
             ' origin.
             getArc.cx = centpointX
@@ -216,7 +222,7 @@ Module DxfConv
                         getArc.sa = endAng : getArc.ea = startAng
                     End If
             End Select
-            getArc.ci = (getArc.ra * 2) * PI * (getArc.ea - getArc.sa) / 360
+            getArc.ci = (getArc.ra * 2) * PI * (getArc.ea - getArc.sa) / (PI * 2)
 
 
             '中点座標
@@ -344,6 +350,7 @@ Module DxfConv
             ' back when the result is assembled.
             If Val(cnvSp(0)) < 0 Then
                 cnvSp(0) = Mid(cnvSp(0), 2)
+                indNum(0) = indNum(0) - 1
                 vMainus = False
             Else
                 vMainus = True
@@ -377,7 +384,7 @@ Module DxfConv
                 Else
                     indU = "0."
                     Dim indManA As Integer
-                    For indManA = 0 To Math.Abs(indA + Val(cnvSp(1)))
+                    For indManA = 0 To -(indA + Val(cnvSp(1)))
                         indU = indU + "0"
                     Next
                     If vMainus = False Then
@@ -414,19 +421,24 @@ Module DxfConv
                         indU = indU + "0"
                     Next
                     indInt = cnvSp(0) + indU
-
+                    ' Fewer exponent places than fraction digits leave the decimal point inside
+                    ' the digits: "1.234E+01" gives "12.34".
+                    If indA - 1 + Val(cnvSp(1)) < Len(cnvSp(0)) Then
+                        indInt = Left(cnvSp(0), indA - 1 + Val(cnvSp(1))) + "." + Mid(cnvSp(0), indA + Val(cnvSp(1)))
+                    End If
                 End If
+                If vMainus = False Then indInt = "-" + indInt
             End If
             ' An exponent of zero matches neither branch, so indInt is still Nothing.
             indConv = indInt
         End Function
 
         ''' <summary>
-        ''' Turns plain digits into exponent notation. Magnitudes from 1 up to below 10 are returned
-        ''' unchanged.
+        ''' Turns plain digits into exponent notation. Zero and magnitudes from 1 up to below 10 are
+        ''' returned unchanged.
         ''' </summary>
         Public Function addConv(ByVal addStr As String) As String
-            If Math.Abs(Val(addStr)) >= 1 And Math.Abs(Val(addStr)) < 10 Then
+            If Math.Abs(Val(addStr)) >= 1 And Math.Abs(Val(addStr)) < 10 Or Val(addStr) = 0 Then
                 addConv = addStr
             ElseIf Math.Abs(Val(addStr)) < 1 Then
                 Dim addDouble As String

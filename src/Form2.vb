@@ -619,8 +619,9 @@ Public Class Form2
 				Call SaveSetting("DXF_Retriever", "colerkind", "08", CStr(selectNum))
 		End Select
 		
-		' Re-shows every colour box, including whichever one the click handler hid. Timer1 is left
-		' running, and its later tick only repeats the restore and stops itself.
+		' Re-shows every colour box, including whichever one the click handler hid. Timer1 is
+		' stopped, so the next popup gets its whole interval.
+		Timer1.Enabled = False
 		PictureBox17.Visible = False
 		
 		PictureBox1.Visible = True
@@ -718,6 +719,7 @@ Public Class Form2
 				Call SaveSetting("DXF_Retriever", "widthkind", "08", CStr(selectNum))
 		End Select
 		
+		Timer1.Enabled = False
 		PictureBox18.Visible = False
 		
 		PictureBox2.Visible = True

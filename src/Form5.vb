@@ -127,7 +127,8 @@ Public Class Form5
     End Sub
 
     ''' <summary>
-    ''' Rebuilds the whole file from the list, swapping in the edit box text for the selected row.
+    ''' Rebuilds the whole file from the list, swapping in the edit box text for the row it is
+    ''' open over, and keeps the rows' checks.
     ''' </summary>
     Private Sub databaseNameing()
         Dim lines As String = ""
@@ -137,14 +138,14 @@ Public Class Form5
             If .Items.Count = 1 Then
                 lines += .Items(0).SubItems(1).Text
                 ' index is still zero here, so this checks the first row.
-                If .Items(index).Selected = True Then
+                If TextBox1.Visible And TextBox1.Tag = index Then
                     lines += vbTab & TextBox1.Text
                 Else
                     lines += vbTab & .Items(0).SubItems(2).Text
                 End If
             ElseIf .Items.Count > 1 Then
                 lines += .Items(0).SubItems(1).Text
-                If .Items(index).Selected = True Then
+                If TextBox1.Visible And TextBox1.Tag = index Then
                     lines += vbTab & TextBox1.Text
                 Else
                     lines += vbTab & .Items(0).SubItems(2).Text
@@ -152,13 +153,18 @@ Public Class Form5
                 For index = 1 To ListView1.Items.Count - 1
                     ' Lines are joined with CrLf, with no newline after the last one.
                     lines += vbCrLf & .Items(index).SubItems(1).Text
-                    If .Items(index).Selected = True Then
+                    If TextBox1.Visible And TextBox1.Tag = index Then
                         lines += vbTab & TextBox1.Text
                     Else
                         lines += vbTab & .Items(index).SubItems(2).Text
                     End If
                 Next
             End If
+
+            Dim checks(.Items.Count) As Boolean
+            For index = 0 To .Items.Count - 1
+                checks(index) = .Items(index).Checked
+            Next
 
             TextBox1.Text = ""
             TextBox1.Visible = False
@@ -175,6 +181,9 @@ Public Class Form5
             Dim lins() As String
             lins = readFile(".\folder.dat")
             list1Show(lins)
+            For index = 0 To .Items.Count - 1
+                .Items(index).Checked = checks(index)
+            Next
 
         End With
     End Sub
@@ -194,6 +203,7 @@ Public Class Form5
                         .Width = ListView1.Width - 300 - 25 - 20
                         .Location = parts
                         .Text = ListView1.Items(index).SubItems(2).Text
+                        .Tag = index
                         .Visible = True
                         .Select()
                     End With
@@ -290,8 +300,7 @@ Public Class Form5
             Else
                 For index = 0 To .Items.Count - 1
 
-                    ' A selected row after the checked one also overwrites folderIndex.
-                    If .Items(index).Checked = True Or .Items(index).Selected = True Then
+                    If .Items(index).Checked = True Then
                         folderIndex = .Items(index).SubItems(1).Text
                         .Items(index).Checked = False
                     End If

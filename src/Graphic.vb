@@ -41,7 +41,10 @@ Module Graphic
         ''' (conventionally 0 to 100). The result goes to the same path with the JPEG extension.
         ''' </summary>
         Public Shared Sub SaveImage(ByVal fileName As String, ByVal quality As Integer)
-            Dim img As New Bitmap(fileName)
+            ' The image is copied and the file let go at once, so the JPEG may replace it.
+            Dim source As New Bitmap(fileName)
+            Dim img As New Bitmap(source)
+            source.Dispose()
             Dim ep As New System.Drawing.Imaging.EncoderParameters(1)
             Dim esq As New System.Drawing.Imaging.EncoderParameter _
                 (System.Drawing.Imaging.Encoder.Quality, quality)
@@ -53,6 +56,7 @@ Module Graphic
             ext = System.IO.Path.GetExtension(ext).ToLower()
             Dim name As String = System.IO.Path.ChangeExtension(fileName, ext)
             img.Save(name, ie, ep)
+            img.Dispose()
         End Sub
 
         ''' <summary>
@@ -203,8 +207,10 @@ Module Graphic
                 saa = CSng(dxfElem(elmNo).ea * 180 / 3.141592653589)
             End If
             ' The sweep is the end angle minus the start angle, in degrees. For example, sa 0 and
-            ' ea pi/2 give 90.
+            ' ea pi/2 give 90. An arc whose start lies above its end passes through angle 0, so
+            ' a full turn is added: sa 5pi/3 and ea pi/3 give 120.
             swa = CSng((dxfElem(elmNo).ea - dxfElem(elmNo).sa) * 180 / 3.141592653589)
+            If swa < 0 Then swa = swa + 360
 
             regrElm(elmNo).sa = CInt(c.convNetAng(saa))
             regrElm(elmNo).sw = CInt(swa)
@@ -256,6 +262,7 @@ Module Graphic
                                     Else
                                         dxfElem(k).sc = False
                                     End If
+                                    Exit Function
                                 End If
 
                             ElseIf regrElm(k).sx > regrElm(k).ex And Math.Abs(sl) <= 1 Then

@@ -39,6 +39,8 @@ Public Class MyComparer
             ret = String.Compare(c1.elmKind, c2.elmKind)
          ElseIf Key = SortKey.elmLenght Then
             ret = c1.elmLenght.CompareTo(c2.elmLenght)
+         ElseIf Key = SortKey.elmColor Then
+            ret = c1.elmColor.CompareTo(c2.elmColor)
          End If
         ' ソート順で調整
         If Order = SortOrder.Descending Then

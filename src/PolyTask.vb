@@ -91,9 +91,8 @@ Module PolyTask
             Dim someStr As String
             Dim someVal As Double
             Static wpolCont As polCont
-            ' Static keeps oneMore across calls, and nothing here sets it back to False. Once one
-            ' polyline takes the direct route (setting off, or a bulge seen), every later polyline
-            ' in the same run does too.
+            ' oneMore starts each polyline from the setting and is set by a bulge seen in it. Either
+            ' sends the polyline the direct route.
             Static oneMore As Object = False
             Dim speedMode As Boolean
             convInfo.ra = 0.3
@@ -103,9 +102,7 @@ Module PolyTask
             ' A missing setting falls back to False, which makes oneMore True and sends polylines
             ' to changeElement1 without smoothing.
             speedMode = GetSetting("DXF_Retriever", "output", "smorthing", False)
-            If Not speedMode Then
-                oneMore = True
-            End If
+            oneMore = Not speedMode
             ReDim polyElement(3000)
             polyInfo.cl = False
             Do
@@ -129,6 +126,7 @@ Module PolyTask
                     If someStr = "VERTEX" Then
                         Do
                             wpolCont = readVertex(fileNo)
+                            If wpolCont.bf Then oneMore = wpolCont.bf
                             If Not wpolCont.ef = True Then
                                 wpolCont = readVertex(fileNo)
                                 If wpolCont.bf Then oneMore = wpolCont.bf
@@ -158,20 +156,22 @@ Module PolyTask
                                 Exit Sub
                             ElseIf wpolCont.ef = True Then
                                 changeElement1()
+                                outCnt = cnt
                                 Call writePolyline()
                                 ReDim polyElement(3000)
                                 ReDim outElement(3000)
                                 vercnt = 0
                                 cnt = 0
+                                outCnt = 0
                                 polyInfo.cl = False
                                 Exit Sub
                             End If
-                        Loop Until EOF(1)
+                        Loop Until EOF(fileNo)
                     End If
                 Else
                     someStr = LineInput(fileNo)
                 End If
-            Loop Until EOF(1)
+            Loop Until EOF(fileNo)
         End Sub
 
         ''' <summary>
@@ -182,8 +182,7 @@ Module PolyTask
             Dim someStr As String
             Dim someVal As Double
             Static wpolCont As polCont
-            ' Static keeps oneMore across calls, and nothing here sets it back to False. Once it
-            ' is True, every later polyline is converted by changeElement1.
+            ' oneMore starts each polyline from the setting and is set by a bulge seen in it.
             Static oneMore As Object = False
             Dim speedMode As Boolean
             Dim GFO As modFile.clsFiler
@@ -194,9 +193,7 @@ Module PolyTask
             convInfo.mo = 1
             convInfo.li = 1000
             speedMode = GetSetting("DXF_Retriever", "output", "smorthing", False)
-            If Not speedMode Then
-                oneMore = True
-            End If
+            oneMore = Not speedMode
             ReDim polyElement(3000)
             polyInfo.cl = False
             Do
@@ -467,10 +464,9 @@ Module PolyTask
                 End If
             Next
 
-            ' A closing segment is added only when both X and Y of the end vertices differ. Ends
-            ' that share one coordinate fall to the final branch and are treated as open.
-            If polyInfo.cl And polyElement(0).X <> polyElement(vercnt - 1).X And _
-            polyInfo.cl And polyElement(0).Y <> polyElement(vercnt - 1).Y Then
+            ' A closing segment is added when the end vertices differ in X or in Y.
+            If polyInfo.cl And (polyElement(0).X <> polyElement(vercnt - 1).X Or _
+            polyElement(0).Y <> polyElement(vercnt - 1).Y) Then
                 newElement(cnt).sx = polyElement(vercnt - 1).X
                 newElement(cnt).sy = polyElement(vercnt - 1).Y
                 newElement(cnt).ex = polyElement(0).X
@@ -499,13 +495,13 @@ Module PolyTask
                 oneVirtual = [conSt].cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(0).fbu = oneVirtual.bu * newElement(0).lo / (newElement(0).lo + newElement(cnt - 1).lo)
                 vera1 = CC.LenghtL(polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
-                newElement(cnt - 1).bbu = oneVirtual.bu * newElement(0).lo / (newElement(cnt - 1).lo + newElement(0).lo)
+                newElement(cnt - 1).bbu = oneVirtual.bu * newElement(cnt - 1).lo / (newElement(cnt - 1).lo + newElement(0).lo)
             ElseIf Not polyInfo.cl And polyElement(0).X = polyElement(vercnt - 1).X And _
             Not polyInfo.cl And polyElement(0).Y = polyElement(vercnt - 1).Y Then
                 oneVirtual = [conSt].cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(0).fbu = oneVirtual.bu * newElement(0).lo / (newElement(0).lo + newElement(cnt - 1).lo)
                 vera1 = CC.LenghtL(polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
-                newElement(cnt - 1).bbu = oneVirtual.bu * newElement(0).lo / (newElement(cnt - 1).lo + newElement(0).lo)
+                newElement(cnt - 1).bbu = oneVirtual.bu * newElement(cnt - 1).lo / (newElement(cnt - 1).lo + newElement(0).lo)
             Else
                 ' Open ends have only one share. Doubling it means the averaging below leaves the
                 ' end segment with its one-sided estimate: a back share of 0.15 becomes 0.3 and
@@ -619,12 +615,12 @@ Module PolyTask
                                 End If
                                 avAve = circum / cctCnt * ratio
                                 If transElement(stock1).bu > 0 Then
-                                    Call Gousei(stock1, ccnt, avAve)
+                                    Call Gousei(stock1, ccnt + 1, avAve)
                                     sbCcnt = ccnt
                                     cctCnt = 0
                                     Exit Sub
                                 Else
-                                    Call Gousei(stock1, ccnt, avAve)
+                                    Call Gousei(stock1, ccnt + 1, avAve)
                                     sbCcnt = ccnt
                                     cctCnt = 0
                                     Exit Sub
@@ -704,7 +700,7 @@ Module PolyTask
                             circum = circum + transElement(ccnt).ra
                             cctCnt = cctCnt + 1
                             ' A run that reaches the last element ends the walk. Gousei is given
-                            ' cnt-1 and extends it so the last element is included.
+                            ' cnt, so the last element is included.
                             If ccnt = cnt - 1 Then
                                 If cctCnt = 0 Then
                                     mama(sbCcnt)
@@ -713,12 +709,12 @@ Module PolyTask
                                 End If
                                 avAve = circum / cctCnt * convInfo.mo
                                 If transElement(koukan).bu > 0 Then
-                                    Call Gousei(koukan, ccnt, avAve)
+                                    Call Gousei(koukan, ccnt + 1, avAve)
                                     sbCcnt = ccnt
                                     cctCnt = 0
                                     Exit Sub
                                 Else
-                                    Call Gousei(koukan, ccnt, avAve)
+                                    Call Gousei(koukan, ccnt + 1, avAve)
                                     sbCcnt = ccnt
                                     cctCnt = 0
                                     Exit Sub
@@ -1371,15 +1367,8 @@ Module PolyTask
             Dim subc As Double
             Dim [conSt] As New threePoint.clsThreePoint
             Dim Cal As New commonCalc.clsCommonCalc
-            ' Callers pass the first index outside the run, except when the run reaches the end.
-            ' Then they pass cnt-1, which is itself part of the run, and raising it to cnt
-            ' includes that element.
-            If s_Point = cnt - 1 Then
-                s_Point = s_Point + 1
-            End If
-            ' Three points are stored per element, so the 1001 slots of perXY cover runs of up to
-            ' 333 elements.
-            ReDim perXY(1000)
+            ' Callers pass the first index outside the run. Three points are stored per element.
+            ReDim perXY(3 * (s_Point - f_Point))
             For pointcnt = f_Point To s_Point - 1
                 sumCircum = sumCircum + transElement(pointcnt).ci
             Next

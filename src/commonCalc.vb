@@ -351,7 +351,7 @@ Module commonCalc
         Public Function convNetAng(ByVal Kakudo As Double) As Double
             Dim noAng As Double
             If Kakudo < 0 Then
-                Kakudo = pi * 2 + Kakudo
+                Kakudo = 360 + Kakudo
             End If
             ' An angle of zero is kept as zero instead of becoming 360.
             If Kakudo = 0 Then

@@ -68,7 +68,13 @@ Module html
                     writeHeder(intHtmlName, fileSpec & numberTrim(CShort(vnum1), num3))
                     blackFlg = False
                 ElseIf ((num4 + 1) Mod (CShort(num1 * num2))) = 0 And fileExpress(intCnt).fg = True Then
-                    If intCnt = fileCnt - 1 Then
+                    ' With one column every cell after a page's first starts its own row.
+                    If num2 = 1 Then
+                        writecellEnd(intHtmlName)
+                        blackFlg = True
+                    End If
+                    ' No page is begun after the last shown file.
+                    If Array.FindIndex(fileExpress, intCnt + 1, fileCnt - 1 - intCnt, Function(f As fileElms) f.fg) < 0 Then
                         htmlOut = htmlOut + 1
                         writeTD(intHtmlName, intCnt, blackFlg)
                         writeEnd(intHtmlName)
@@ -95,7 +101,7 @@ Module html
                         writecellEnd(intHtmlName)
                         blackFlg = True
                     Else
-                        If intCnt = fileCnt - 1 Then
+                        If Array.FindIndex(fileExpress, intCnt + 1, fileCnt - 1 - intCnt, Function(f As fileElms) f.fg) < 0 Then
                             htmlOut = htmlOut + 1
                             writeTD(intHtmlName, intCnt, blackFlg)
                             num4 = num4 + 1

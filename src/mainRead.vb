@@ -17,11 +17,10 @@ Module mainRead
 
 
         ''' <summary>
-        ''' Counts lines in the system default ANSI encoding. Lines is Short, so a file of more than
-        ''' 32767 lines overflows.
+        ''' Counts lines in the system default ANSI encoding.
         ''' </summary>
-        Public Function getFileLines(ByVal tergrtName As String) As Short
-            Dim Lines As Short
+        Public Function getFileLines(ByVal tergrtName As String) As Integer
+            Dim Lines As Integer
             Dim aLine As String
             Dim fileStreamRed As New System.IO.StreamReader(tergrtName, System.Text.Encoding.Default)
             While fileStreamRed.Peek() <> -1
@@ -29,6 +28,7 @@ Module mainRead
                 System.Diagnostics.Debug.WriteLine(aLine)
                 Lines = Lines + 1
             End While
+            fileStreamRed.Close()
             getFileLines = Lines
         End Function
         Public Function readDxf_new(ByVal myfileName As String) As readData
@@ -47,6 +47,7 @@ Module mainRead
             '要素の初期化
             dxfElem = Nothing
             dxfLines = Nothing
+            lineLeng = Nothing : arcRad = Nothing : circDia = Nothing : pointDia = Nothing
 
             ' ec counts the filled entries of dxfElem. Every reader writes at dxfElem(ec) and then
             ' increments it.
@@ -508,7 +509,7 @@ Module mainRead
                     Case 8
                         cnt = cnt + 1
                         readline = dxfLines(cnt)
-                        dxfElem(ec).la = Val(readline)
+                        dxfElem(ec).la = readline
                     Case 6
                         cnt = cnt + 1
                         readline = dxfLines(cnt)
@@ -544,7 +545,7 @@ Module mainRead
 
             cComp = New commonCalc.clsCommonCalc
             dxfElem(ec).le = cComp.LenghtL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
-            dxfElem(ec).an = cComp.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).ey)
+            dxfElem(ec).an = cComp.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).sx)
             rLimAera = cComp.rectangSearchL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
             dxfElem(ec).bx = rLimAera.bx
             dxfElem(ec).by = rLimAera.by
@@ -573,7 +574,7 @@ Module mainRead
                     Case 8
                         cnt = cnt + 1
                         readline = dxfLines(cnt)
-                        dxfElem(ec).la = Val(readline)
+                        dxfElem(ec).la = readline
                     Case 6
                         cnt = cnt + 1
                         readline = dxfLines(cnt)
@@ -685,7 +686,7 @@ Module mainRead
                     Case 8
                         cnt = cnt + 1
                         readline = dxfLines(cnt)
-                        dxfElem(ec).la = Val(readline)
+                        dxfElem(ec).la = readline
                     Case 6
                         cnt = cnt + 1
                         readline = dxfLines(cnt)
@@ -763,7 +764,7 @@ Module mainRead
                 Else
                     readline = LineInput(fileNo)
                 End If
-            Loop While Not EOF(1)
+            Loop While Not EOF(fileNo)
             dxfElem(ec).ex = dxfElem(ec).sx
             dxfElem(ec).ey = dxfElem(ec).sy
             dxfElem(ec).cx = dxfElem(ec).sx
@@ -800,7 +801,7 @@ Module mainRead
                 Select Case Val(readline)
                     Case 8
                         readline = LineInput(fileNo)
-                        dxfElem(ec).la = Val(readline)
+                        dxfElem(ec).la = readline
                     Case 6
                         readline = LineInput(fileNo)
                         dxfElem(ec).va = readline
@@ -824,11 +825,11 @@ Module mainRead
                     Case Else
                         readline = LineInput(fileNo)
                 End Select
-            Loop While Not EOF(1)
+            Loop While Not EOF(fileNo)
 
             cComp = New commonCalc.clsCommonCalc
             dxfElem(ec).le = cComp.LenghtL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
-            dxfElem(ec).an = cComp.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).ey)
+            dxfElem(ec).an = cComp.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).sx)
             rLimAera = cComp.rectangSearchL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
             dxfElem(ec).bx = rLimAera.bx
             dxfElem(ec).by = rLimAera.by
@@ -849,7 +850,7 @@ Module mainRead
                 Select Case Val(readline)
                     Case 8
                         readline = LineInput(fileNo)
-                        dxfElem(ec).la = Val(readline)
+                        dxfElem(ec).la = readline
                     Case 6
                         readline = LineInput(fileNo)
                         dxfElem(ec).va = readline
@@ -876,7 +877,7 @@ Module mainRead
                     Case Else
                         readline = LineInput(fileNo)
                 End Select
-            Loop While Not EOF(1)
+            Loop While Not EOF(fileNo)
             '開始角、終了角有無のチェック
             If dxfElem(ec).ea = 0 Then
                 dxfElem(ec).ea = 2 * 3.141592653589
@@ -940,7 +941,7 @@ Module mainRead
                 Select Case Val(readline)
                     Case 8
                         readline = LineInput(fileNo)
-                        dxfElem(ec).la = Val(readline)
+                        dxfElem(ec).la = readline
                     Case 6
                         readline = LineInput(fileNo)
                         dxfElem(ec).va = readline
@@ -961,7 +962,7 @@ Module mainRead
                     Case Else
                         readline = LineInput(fileNo)
                 End Select
-            Loop While Not EOF(1)
+            Loop While Not EOF(fileNo)
             dxfElem(ec).sx = dxfElem(ec).cx - dxfElem(ec).ra
             dxfElem(ec).sy = dxfElem(ec).cy - dxfElem(ec).ra
             dxfElem(ec).ex = dxfElem(ec).cx + dxfElem(ec).ra

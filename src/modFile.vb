@@ -177,7 +177,7 @@ Module modFile
 
             Select Case cutFlg
                 Case True
-                    Select Case GetAttr(fileStr)
+                    Select Case GetAttr(fileStr) And FileAttribute.Directory
                         Case FileAttribute.Directory
                             If InStr(fileStr, "\") = 0 Then
                                 delimFileStr = Split(fileStr, ":")
@@ -196,7 +196,7 @@ Module modFile
                             End If
                     End Select
                 Case False
-                    Select Case GetAttr(fileStr)
+                    Select Case GetAttr(fileStr) And FileAttribute.Directory
                         Case FileAttribute.Directory
                             ' A folder path passed with cutFlg False is returned as itself plus
                             ' "\".
@@ -263,6 +263,8 @@ Module modFile
             For i = 1 To chrNum
                 If nameNumber(Mid(firstStr, i, 1)) > nameNumber(Mid(secStr, i, 1)) Then
                     blSortFlg = True
+                    Exit For
+                ElseIf nameNumber(Mid(firstStr, i, 1)) < nameNumber(Mid(secStr, i, 1)) Then
                     Exit For
                 End If
             Next

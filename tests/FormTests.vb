@@ -47,14 +47,28 @@ Public Class FormTests
     <Fact>
     Sub Form5RenamesAndDeletesRowsAndTheMainWindowFollows()
         Dim folder As String = newFolder()
-        Using form As Form3 = mainForm("/data/a" & vbTab & "A" & vbCrLf & "/data/b" & vbTab & "B")
+        Using form As Form3 = mainForm("/data/a" & vbTab & "A" & vbCrLf & "/data/b" & vbTab & "B" & vbCrLf & "/data/c" & vbTab & "C")
             form.データフォルダ選択ToolStripMenuItem.PerformClick()
             Dim list As Form5 = Application.OpenForms.OfType(Of Form5)().Single()
+            Dim names As String = folderDat()
+            ' Rows selected with the keys open no edit box, so the name button keeps their names.
             list.ListView1.Items(1).Selected = True
+            list.ListView1.Items(2).Selected = True
+            list.Button3.PerformClick()
+            Assert.Equal(names, folderDat())
+            ' A click opens the box over the first selected row, and only that row is renamed.
+            list.ListView1.Items(1).Selected = True
+            list.ListView1.Items(2).Selected = True
+            clickOn(list.ListView1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
             list.TextBox1.Text = "改名"
             list.Button3.PerformClick()
-            Assert.Equal("/data/a" & vbTab & "A" & vbCrLf & "/data/b" & vbTab & "改名", folderDat())
+            Assert.Equal("/data/a" & vbTab & "A" & vbCrLf & "/data/b" & vbTab & "改名" & vbCrLf & "/data/c" & vbTab & "C", folderDat())
+            ' Leaving the edit box for the delete button keeps the checks.
+            list.ListView1.Items(2).Selected = True
+            clickOn(list.ListView1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
             list.ListView1.Items(0).Checked = True
+            list.ListView1.Items(2).Checked = True
+            clickOn(list.TextBox1, "OnLostFocus", EventArgs.Empty)
             list.Button2.PerformClick()
             Assert.Equal("/data/b" & vbTab & "改名", folderDat())
             list.Close()

@@ -48,6 +48,30 @@ Public Class PolylineTests
     End Sub
 
     <Fact>
+    Sub SmoothingEndsARunBeforeAnElementOffItsCircle()
+        ' The last segment leaves the circle, so it stays an element of its own.
+        read(True, polyline(onCircle(0, 180).Concat({0, -50}).ToArray()))
+        Assert.Equal(2, ec)
+        Assert.Equal({-40.0, 20.0, 50.0}, {Math.Round(dxfElem(0).ex, 6), Math.Round(dxfElem(0).ey, 6), Math.Round(dxfElem(0).ra, 6)})
+        Assert.Equal({-40.0, 20.0, 0.0, -50.0}, {Math.Round(dxfElem(1).sx, 6), Math.Round(dxfElem(1).sy, 6), dxfElem(1).ex, dxfElem(1).ey})
+        ' A run of more than 333 arcs, vertices every half degree.
+        Dim vertices As New List(Of Double)
+        For angle As Double = 0 To 200 Step 0.5
+            vertices.AddRange({10 + 50 * Math.Cos(angle * Math.PI / 180), 20 + 50 * Math.Sin(angle * Math.PI / 180)})
+        Next
+        read(True, polyline(vertices.ToArray()))
+        Assert.Equal(1, ec)
+        Assert.Equal(50, dxfElem(0).ra, 4)
+    End Sub
+
+    <Fact>
+    Sub ClosedOutlinesGetTheirClosingSegment()
+        ' The first and last vertices share x, as an upright rectangle's do.
+        Dim result As readData = read(True, polyline({0, 0, 30, 0, 30, 10, 0, 10}, , 1))
+        Assert.Equal(4, ec)
+    End Sub
+
+    <Fact>
     Sub SmoothingFitsAWholeCircleToAClosedRun()
         ' Twelve vertices every 30 degrees, closed by code 70 = 1.
         read(True, polyline(onCircle(0, 330), , 1))
@@ -110,6 +134,13 @@ Public Class PolylineTests
         Assert.Equal(10, dxfElem(0).ra, 6)
         Assert.Equal(-Math.PI, dxfElem(0).sa, 6)
         Assert.Equal(0, dxfElem(0).ea, 6)
+        ' Bulge 1 + √2 is three quarters of a circle, so the centre lies below the chord.
+        read(smoothing, polyline({5, 0, 25, 0}, " 42 2.414213562373095"))
+        Assert.Equal({15.0, -10.0}, {Math.Round(dxfElem(0).cx, 6), Math.Round(dxfElem(0).cy, 6)})
+        Assert.Equal(-5 * Math.PI / 4, dxfElem(0).sa, 6)
+        Assert.Equal(Math.PI / 4, dxfElem(0).ea, 6)
+        Assert.Equal(10 * Math.Sqrt(2) * 3 * Math.PI / 2, dxfElem(0).le, 4)
+        Assert.Equal(20 * Math.PI / 2, (New DxfConv.clsDxfConv).getArc(5, 0, 25, 0, 1).ci, 6)
     End Sub
 
     <Fact>

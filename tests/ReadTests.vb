@@ -9,11 +9,28 @@ Public Class ReadTests
             "ARC 8 0 62 2 10 0 20 0 40 10 50 0 51 90",
             "CIRCLE 8 0 62 3 10 50 20 50 40 5",
             "POINT 8 0 62 4 10 5 20 7")
-        Dim result As readData = (New mainRead.clsMainRead).readDxf_new(file)
+        Dim reader As New mainRead.clsMainRead
+        Dim result As readData = reader.readDxf_new(file)
         Dim total As Single = CSng(50 + 10 * Pi / 2 + 10 * Pi + 2 * Pi)
         Assert.Equal("0-4" & vbTab & "1" & vbCrLf & "50-1" & vbTab & "1" & vbCrLf & "10-2" & vbTab & "1" & vbCrLf &
                      "10-3" & vbTab & "1" & vbCrLf & total & vbCrLf, result.co)
         Assert.Equal(total, result.ll, 3)
+        Assert.Equal(Math.Atan(40 / 30), dxfElem(0).an, 9)
+        ' The same reader gives the next file a report of its own.
+        result = reader.readDxf_new(writeDxf(folder, "b.dxf", "LINE 8 0 62 1 10 0 20 0 11 3 21 4"))
+        Assert.Equal("noelmP" & vbCrLf & "5-1" & vbTab & "1" & vbCrLf & "noelmA" & vbCrLf & "noelmC" & vbCrLf & "5" & vbCrLf, result.co)
+        IO.File.WriteAllLines(file, Enumerable.Repeat("0", 40000))
+        Assert.Equal(40000, reader.getFileLines(file))
+    End Sub
+
+    <Fact>
+    Sub NumbersTurnBetweenExponentAndPlainDigits()
+        Dim conv As New DxfConv.clsDxfConv
+        Assert.Equal("-1500", conv.indConv("-1.5E+03"))
+        Assert.Equal("12.34", conv.indConv("1.234E+01"))
+        Assert.Equal("0.15", conv.indConv("1.5E-01"))
+        Assert.Equal("0.0015", conv.indConv("1.5E-03"))
+        Assert.Equal("0", conv.addConv("0"))
     End Sub
 
     <Fact>

@@ -24,12 +24,15 @@ Public Class SearchFormTests
     Sub OpensOnTheScreenOverTheFolderList()
         Using list As New Form5 With {.StartPosition = FormStartPosition.Manual, .Location = Point.Empty}
             folder = newFolder()
-            IO.File.WriteAllText(".\folder.dat", folder & vbTab & "A", Text.Encoding.GetEncoding(932))
+            IO.File.WriteAllText(".\folder.dat", folder & vbTab & "A" & vbCrLf & "/data/other" & vbTab & "B", Text.Encoding.GetEncoding(932))
             list.Show()
             list.ListView1.Items(0).Checked = True
+            ' The checked row is searched, not the selected one.
+            list.ListView1.Items(1).Selected = True
             Dim bounds As Rectangle
             whileOpen(Of Form4)(Sub() list.Button1.PerformClick(), Sub(form) bounds = form.Bounds)
             Assert.True(Screen.GetWorkingArea(bounds).Contains(bounds), bounds.ToString())
+            Assert.Equal(folder, folderIndex)
         End Using
     End Sub
 
@@ -106,6 +109,9 @@ Public Class SearchFormTests
             Assert.True(dxfElem(0).sc)
             Assert.False(dxfElem(1).sc)
             Assert.NotSame(shown, form.PictureBox1.Image)
+            ' Near the corner both lines are within reach, and one click selects one of them.
+            clickOn(form.PictureBox1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 293, 184, 0))
+            Assert.False(dxfElem(0).sc Or dxfElem(1).sc)
         End Using
     End Sub
 
@@ -163,6 +169,16 @@ Public Class SearchFormTests
                 Assert.False(IO.File.Exists(IO.Path.Combine(folder, "DXF_Data00003.html")))
                 Assert.Equal({"", IO.Path.Combine(folder, "DXF_Data00001.html"), IO.Path.Combine(folder, "DXF_Data00002.html")},
                              IO.File.ReadAllText(IO.Path.Combine(folder, "Output", "datum.dat")).Split({vbCrLf}, StringSplitOptions.None))
+                ' Two rows of one column fill on memo3, and the unchecked files after it begin
+                ' no page.
+                SaveSetting("DXF_Retriever", "output", "rowval", "2")
+                SaveSetting("DXF_Retriever", "output", "colval", "1")
+                form.ListView1.Items(2).Checked = False
+                form.ListView1.Items(3).Checked = False
+                Assert.Equal(2, form.makePages(False))
+                Assert.Matches(New Text.RegularExpressions.Regex("plan2.*</TR><TR>.*memo3", Text.RegularExpressions.RegexOptions.Singleline),
+                               IO.File.ReadAllText(IO.Path.Combine(folder, "DXF_View00001.html")))
+                Assert.False(IO.File.Exists(IO.Path.Combine(folder, "DXF_View00002.html")))
             End Using
         Finally
             SaveSetting("DXF_Retriever", "output", "rowval", "10")
