@@ -18,8 +18,7 @@ Public Class Form4
     End Sub
 
     ''' <summary>
-    ''' Makes one fileExpress entry for each .dxf file in folderIndex. Each file is read with a new
-    ''' clsMainRead, since the summary arrays live in the instance.
+    ''' Makes one fileExpress entry for each .dxf file in folderIndex.
     ''' </summary>
     Private Sub readFolder()
         Dim cFiler As New modFile.clsFiler
