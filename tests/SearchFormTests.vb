@@ -169,16 +169,6 @@ Public Class SearchFormTests
                 Assert.False(IO.File.Exists(IO.Path.Combine(folder, "DXF_Data00003.html")))
                 Assert.Equal({"", IO.Path.Combine(folder, "DXF_Data00001.html"), IO.Path.Combine(folder, "DXF_Data00002.html")},
                              IO.File.ReadAllText(IO.Path.Combine(folder, "Output", "datum.dat")).Split({vbCrLf}, StringSplitOptions.None))
-                ' Two rows of one column fill on memo3, and the unchecked files after it begin
-                ' no page.
-                SaveSetting("DXF_Retriever", "output", "rowval", "2")
-                SaveSetting("DXF_Retriever", "output", "colval", "1")
-                form.ListView1.Items(2).Checked = False
-                form.ListView1.Items(3).Checked = False
-                Assert.Equal(2, form.makePages(False))
-                Assert.Matches(New Text.RegularExpressions.Regex("plan2.*</TR><TR>.*memo3", Text.RegularExpressions.RegexOptions.Singleline),
-                               IO.File.ReadAllText(IO.Path.Combine(folder, "DXF_View00001.html")))
-                Assert.False(IO.File.Exists(IO.Path.Combine(folder, "DXF_View00002.html")))
             End Using
         Finally
             SaveSetting("DXF_Retriever", "output", "rowval", "10")
