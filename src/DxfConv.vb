@@ -7,9 +7,6 @@ Module DxfConv
         ''' from the start point.
         ''' </summary>
         Public Function getArc(ByVal stpointX As Double, ByVal stpointY As Double, ByVal enpointX As Double, ByVal enpointY As Double, ByVal polyMount As Double) As threePntData
-            ' getpointAngle declares the same literal. Keep the two equal, because angles from
-            ' there are shifted here by PI * 2.
-            Const PI As Double = 3.141592653589
             Dim vector As Double
             ' vector is 0 for a positive bulge and 1 otherwise, so a zero bulge is handled as 1.
             vector = getVector(polyMount)
@@ -197,59 +194,59 @@ Module DxfConv
 
             Dim startAng As Double
             Dim endAng As Double
-            ' Both angles are in radians, in the range 0 up to PI * 2.
+            ' Both angles are in radians, in the range 0 up to pi * 2.
             startAng = getpointAngle(centpointX, centpointY, stpointX, stpointY)
             endAng = getpointAngle(centpointX, centpointY, enpointX, enpointY)
 
             ' The result always runs from sa up to ea. For vector 1 the end points are swapped,
-            ' and when sa would exceed ea it is lowered by PI * 2.
+            ' and when sa would exceed ea it is lowered by pi * 2.
             Select Case vector
                 Case 0
                     ' Equal zero angles are stored as a full turn.
                     If startAng = 0 And endAng = 0 Then
-                        getArc.sa = startAng : getArc.ea = PI * 2
+                        getArc.sa = startAng : getArc.ea = pi * 2
                     ElseIf startAng > endAng Then
-                        getArc.sa = startAng - PI * 2 : getArc.ea = endAng
+                        getArc.sa = startAng - pi * 2 : getArc.ea = endAng
                     Else
                         getArc.sa = startAng : getArc.ea = endAng
                     End If
                 Case 1
                     If startAng = 0 And endAng = 0 Then
-                        getArc.sa = endAng : getArc.ea = PI * 2
+                        getArc.sa = endAng : getArc.ea = pi * 2
                     ElseIf startAng < endAng Then
-                        getArc.sa = endAng - PI * 2 : getArc.ea = startAng
+                        getArc.sa = endAng - pi * 2 : getArc.ea = startAng
                     Else
                         getArc.sa = endAng : getArc.ea = startAng
                     End If
             End Select
-            getArc.ci = (getArc.ra * 2) * PI * (getArc.ea - getArc.sa) / (PI * 2)
+            getArc.ci = (getArc.ra * 2) * pi * (getArc.ea - getArc.sa) / (pi * 2)
 
 
             '中点座標
             Dim midAng As Double
             midAng = (getArc.sa + (getArc.ea - getArc.sa) / 2)
-            If midAng < 0 Then midAng = PI * 2 + midAng
-            If midAng > PI * 2 Then midAng -= PI * 2
+            If midAng < 0 Then midAng = pi * 2 + midAng
+            If midAng > pi * 2 Then midAng -= pi * 2
             ' Each branch folds the angle into the first quadrant and applies the signs of that
             ' quadrant.
-            If midAng >= 0 And midAng < PI / 2 Or midAng = PI * 2 Then
+            If midAng >= 0 And midAng < pi / 2 Or midAng = pi * 2 Then
                 getArc.mx = getArc.cx + getArc.ra * Math.Cos(midAng)
                 getArc.my = getArc.cy + getArc.ra * Math.Sin(midAng)
-            ElseIf midAng = PI / 2 Then
+            ElseIf midAng = pi / 2 Then
                 getArc.mx = getArc.cx
                 getArc.my = getArc.cy + getArc.ra
-            ElseIf midAng > PI / 2 And midAng <= PI Then
-                getArc.mx = getArc.cx - getArc.ra * Math.Cos(PI - midAng)
-                getArc.my = getArc.cy + getArc.ra * Math.Sin(PI - midAng)
-            ElseIf midAng > PI And midAng < PI * 3 / 2 Then
-                getArc.mx = getArc.cx - getArc.ra * Math.Cos(midAng - PI)
-                getArc.my = getArc.cy - getArc.ra * Math.Sin(midAng - PI)
-            ElseIf midAng = PI * 3 / 2 Then
+            ElseIf midAng > pi / 2 And midAng <= pi Then
+                getArc.mx = getArc.cx - getArc.ra * Math.Cos(pi - midAng)
+                getArc.my = getArc.cy + getArc.ra * Math.Sin(pi - midAng)
+            ElseIf midAng > pi And midAng < pi * 3 / 2 Then
+                getArc.mx = getArc.cx - getArc.ra * Math.Cos(midAng - pi)
+                getArc.my = getArc.cy - getArc.ra * Math.Sin(midAng - pi)
+            ElseIf midAng = pi * 3 / 2 Then
                 getArc.mx = getArc.cx
                 getArc.my = getArc.cy - getArc.ra
-            ElseIf midAng > PI * 3 / 2 And midAng < PI * 2 Then
-                getArc.mx = getArc.cx + getArc.ra * Math.Cos(PI * 2 - midAng)
-                getArc.my = getArc.cy - getArc.ra * Math.Sin(PI * 2 - midAng)
+            ElseIf midAng > pi * 3 / 2 And midAng < pi * 2 Then
+                getArc.mx = getArc.cx + getArc.ra * Math.Cos(pi * 2 - midAng)
+                getArc.my = getArc.cy - getArc.ra * Math.Sin(pi * 2 - midAng)
             Else
                 ' Reached when midAng is NaN, since every comparison above is then False. The
                 ' fields below stay unset.
@@ -275,7 +272,7 @@ Module DxfConv
 
         ''' <summary>
         ''' The bulge is the tangent of a quarter of the included angle, and radius = half chord /
-        ''' sin(half angle). Example: chord 2, bulge 1 gives an angle of PI and a radius of 1.
+        ''' sin(half angle). Example: chord 2, bulge 1 gives an angle of pi and a radius of 1.
         ''' </summary>
         Private Function getRad(ByVal stpointX As Double, ByVal stpointY As Double, ByVal enpointX As Double, ByVal enpointY As Double, ByVal polyMount As Double) As Double
             Dim s As Double
@@ -292,7 +289,6 @@ Module DxfConv
         ''' positive x axis.
         ''' </summary>
         Private Function getpointAngle(ByVal centpointX As Double, ByVal centpointY As Double, ByVal pointX As Double, ByVal pointY As Double) As Double
-            Const PI As Double = 3.141592653589
             Dim ansX As Double
             Dim ansY As Double
             Dim answer As Double
@@ -305,15 +301,15 @@ Module DxfConv
             If centpointX < pointX And centpointY <= pointY Then
                 getpointAngle = answer
             ElseIf centpointX = pointX And centpointY < pointY Then
-                getpointAngle = PI / 2
+                getpointAngle = pi / 2
             ElseIf centpointX > pointX And centpointY <= pointY Then
-                getpointAngle = PI - answer
+                getpointAngle = pi - answer
             ElseIf centpointX > pointX And centpointY > pointY Then
-                getpointAngle = PI + answer
+                getpointAngle = pi + answer
             ElseIf centpointX = pointX And centpointY > pointY Then
-                getpointAngle = PI * 3 / 2
+                getpointAngle = pi * 3 / 2
             ElseIf centpointX < pointX And centpointY > pointY Then
-                getpointAngle = PI * 2 - answer
+                getpointAngle = pi * 2 - answer
             Else
                 ' For coincident points the message is shown and the function returns 0.
                 MsgBox("角度を計算する点が同一です。", , "演算エラー　DXFレトリバー")

@@ -202,14 +202,14 @@ Module Graphic
             ' A negative end angle is wrapped by 2*pi before it is turned into degrees. For
             ' example, -pi/2 becomes 270.
             If grElm(elmNo).ea < 0 Then
-                saa = CSng((dxfElem(elmNo).ea + 6.283185307178) * 180 / 3.141592653589)
+                saa = CSng((dxfElem(elmNo).ea + 2 * pi) * 180 / pi)
             Else
-                saa = CSng(dxfElem(elmNo).ea * 180 / 3.141592653589)
+                saa = CSng(dxfElem(elmNo).ea * 180 / pi)
             End If
             ' The sweep is the end angle minus the start angle, in degrees. For example, sa 0 and
             ' ea pi/2 give 90. An arc whose start lies above its end passes through angle 0, so
             ' a full turn is added: sa 5pi/3 and ea pi/3 give 120.
-            swa = CSng((dxfElem(elmNo).ea - dxfElem(elmNo).sa) * 180 / 3.141592653589)
+            swa = CSng((dxfElem(elmNo).ea - dxfElem(elmNo).sa) * 180 / pi)
             If swa < 0 Then swa = swa + 360
 
             regrElm(elmNo).sa = CInt(c.convNetAng(saa))
@@ -339,7 +339,7 @@ Module Graphic
                             ' When sa is greater than ea the arc passes through angle 0. The click
                             ' angle is then accepted from sa up to 2*pi or from 0 up to ea.
                             If dxfElem(k).sa > dxfElem(k).ea Then
-                                If su >= dxfElem(k).sa And su <= 6.283185307178 And dxfElem(k).fl >= 0 Or _
+                                If su >= dxfElem(k).sa And su <= 2 * pi And dxfElem(k).fl >= 0 Or _
                                     su >= 0 And su <= dxfElem(k).ea And dxfElem(k).fl >= 0 Then
                                     elmSearch = True
                                     If Not dxfElem(k).sc Then
@@ -350,7 +350,7 @@ Module Graphic
                                     Exit Function
                                 End If
                             ElseIf dxfElem(k).sa < 0 Then
-                                If su >= dxfElem(k).sa + 6.283185307178 And su <= 6.283185307178 And dxfElem(k).fl >= 0 Or _
+                                If su >= dxfElem(k).sa + 2 * pi And su <= 2 * pi And dxfElem(k).fl >= 0 Or _
                                     su >= dxfElem(k).sa And su <= dxfElem(k).ea And dxfElem(k).fl >= 0 Then
                                     elmSearch = True
                                     If Not dxfElem(k).sc Then

@@ -559,7 +559,7 @@ Module PolyTask
                     ' The pi factors cancel, leaving ra*(ea-sa). With ra 2 and an angle span of
                     ' 1.5 this is 3, an arc length when the angles are in radians. Gousei uses
                     ' this ci to place the middle point of a merged arc.
-                    transElement(ccnt).ci = oneVirtual.ra * 3.141592653589 * 2 * (oneVirtual.ea - oneVirtual.sa) / (2 * 3.141592653589)
+                    transElement(ccnt).ci = oneVirtual.ra * pi * 2 * (oneVirtual.ea - oneVirtual.sa) / (2 * pi)
                 End If
                 ' These three assignments apply to every element and replace the layer, linetype
                 ' and colour set in either branch above.
@@ -854,7 +854,7 @@ Module PolyTask
                     outElement(0).ea = oneVirtualArc.ea
                     outElement(0).ra = oneVirtualArc.ra
                     outElement(0).bu = oneVirtualArc.bu
-                    outElement(0).ci = oneVirtualArc.ra * 2 * 3.141592653589 * (oneVirtualArc.ea - oneVirtualArc.sa) / (2 * 3.141592653589)
+                    outElement(0).ci = oneVirtualArc.ra * 2 * pi * (oneVirtualArc.ea - oneVirtualArc.sa) / (2 * pi)
                     pointWk = SM.getmidPoint(oneVirtualArc.cx, oneVirtualArc.cy, oneVirtualArc.ra, oneVirtualArc.sa, oneVirtualArc.ea)
                     outElement(0).mx = pointWk.X
                     outElement(0).my = pointWk.Y
@@ -952,12 +952,12 @@ Module PolyTask
                     outElement(0).ey = outElement(0).ey
                     outElement(0).cx = threeVirtual.cx
                     outElement(0).cy = threeVirtual.cy
-                    outElement(0).sa = threeVirtual.sa * 180 / 3.141592653589
-                    outElement(0).ea = threeVirtual.ea * 180 / 3.141592653589
+                    outElement(0).sa = threeVirtual.sa * 180 / pi
+                    outElement(0).ea = threeVirtual.ea * 180 / pi
                     outElement(0).ra = threeVirtual.ra
                     outElement(0).bu = threeVirtual.bu
-                    outElement(0).ci = threeVirtual.ra * 2 * 3.141592653589 * (threeVirtual.ea - threeVirtual.sa) / (2 * 3.141592653589)
-                    SM.getmidPoint(threeVirtual.cx, threeVirtual.cy, threeVirtual.ra, threeVirtual.sa * 180 / 3.141592653589, threeVirtual.ea * 180 / 3.141592653589)
+                    outElement(0).ci = threeVirtual.ra * 2 * pi * (threeVirtual.ea - threeVirtual.sa) / (2 * pi)
+                    SM.getmidPoint(threeVirtual.cx, threeVirtual.cy, threeVirtual.ra, threeVirtual.sa * 180 / pi, threeVirtual.ea * 180 / pi)
                     outElement(0).mx = pointWk.X
                     outElement(0).my = pointWk.Y
                     outCnt = outCnt - 1
@@ -1005,13 +1005,13 @@ Module PolyTask
                     dxfElem(ec).ea = outElement(ccnt).ea
                     dxfElem(ec).ra = outElement(ccnt).ra
                     dxfElem(ec).bu = outElement(ccnt).bu
-                    dxfElem(outCnt).ci = outElement(ccnt).ra * 2 * 3.141592653589 * (outElement(ccnt).ea - outElement(ccnt).sa) / (2 * 3.141592653589)
+                    dxfElem(outCnt).ci = outElement(ccnt).ra * 2 * pi * (outElement(ccnt).ea - outElement(ccnt).sa) / (2 * pi)
 
                     midPointWk = CC.getmidPoint(outElement(ccnt).cx, outElement(ccnt).cy, outElement(ccnt).ra, outElement(ccnt).sa, outElement(ccnt).ea)
                     dxfElem(ec).mx = midPointWk.X
                     dxfElem(ec).my = midPointWk.Y
 
-                    dxfElem(ec).ci = dxfElem(ec).ra * 3.141592653589 * 2 * (dxfElem(ec).ea - dxfElem(ec).sa) / (2 * 3.141592653589)
+                    dxfElem(ec).ci = dxfElem(ec).ra * pi * 2 * (dxfElem(ec).ea - dxfElem(ec).sa) / (2 * pi)
 
                 End If
                 Select Case dxfElem(ec).fi
@@ -1092,13 +1092,13 @@ Module PolyTask
                     dxfElem(ec).ea = transElement(ccnt).ea
                     dxfElem(ec).ra = transElement(ccnt).ra
                     dxfElem(ec).bu = transElement(ccnt).bu
-                    dxfElem(outCnt).ci = transElement(ccnt).ra * 2 * 3.141592653589 * (transElement(ccnt).ea - transElement(ccnt).sa) / (2 * 3.141592653589)
+                    dxfElem(outCnt).ci = transElement(ccnt).ra * 2 * pi * (transElement(ccnt).ea - transElement(ccnt).sa) / (2 * pi)
 
                     midPointWk = CC.getmidPoint(transElement(ccnt).cx, transElement(ccnt).cy, transElement(ccnt).ra, transElement(ccnt).sa, transElement(ccnt).ea)
                     dxfElem(ec).mx = midPointWk.X
                     dxfElem(ec).my = midPointWk.Y
 
-                    dxfElem(ec).ci = dxfElem(ec).ra * 3.141592653589 * 2 * (dxfElem(ec).ea - dxfElem(ec).sa) / (2 * 3.141592653589)
+                    dxfElem(ec).ci = dxfElem(ec).ra * pi * 2 * (dxfElem(ec).ea - dxfElem(ec).sa) / (2 * pi)
 
                 End If
                 Select Case dxfElem(ec).fi
@@ -1183,13 +1183,13 @@ Module PolyTask
                     dxfElem(ec).ea = outElement(ccnt).ea
                     dxfElem(ec).ra = outElement(ccnt).ra
                     dxfElem(ec).bu = outElement(ccnt).bu
-                    dxfElem(ec).le = outElement(ccnt).ra * 2 * 3.141592653589 * (outElement(ccnt).ea - outElement(ccnt).sa) / (2 * 3.141592653589)
+                    dxfElem(ec).le = outElement(ccnt).ra * 2 * pi * (outElement(ccnt).ea - outElement(ccnt).sa) / (2 * pi)
 
                     midPointWk = CC.getmidPoint(outElement(ccnt).cx, outElement(ccnt).cy, outElement(ccnt).ra, outElement(ccnt).sa, outElement(ccnt).ea)
                     dxfElem(ec).mx = midPointWk.X
                     dxfElem(ec).my = midPointWk.Y
 
-                    dxfElem(ec).ci = dxfElem(ec).ra * 3.141592653589 * 2 * (dxfElem(ec).ea - dxfElem(ec).sa) / (2 * 3.141592653589)
+                    dxfElem(ec).ci = dxfElem(ec).ra * pi * 2 * (dxfElem(ec).ea - dxfElem(ec).sa) / (2 * pi)
 
                 End If
                 ' fi 1 is a line, 2 an arc and 3 a circle. Arcs and circles also get the full
@@ -1342,7 +1342,7 @@ Module PolyTask
             outElement(outCnt).ea = transElement(no).ea
             outElement(outCnt).ra = transElement(no).ra
             outElement(outCnt).bu = transElement(no).bu
-            outElement(outCnt).ci = transElement(no).ra * 2 * 3.141592653589 * (transElement(no).ea - transElement(no).sa) / (2 * 3.141592653589)
+            outElement(outCnt).ci = transElement(no).ra * 2 * pi * (transElement(no).ea - transElement(no).sa) / (2 * pi)
 
             midPointWk = supportObj.getmidPoint(transElement(no).cx, transElement(no).cy, transElement(no).ra, transElement(no).sa, transElement(no).ea)
             outElement(outCnt).mx = midPointWk.X
@@ -1433,7 +1433,7 @@ Module PolyTask
             outElement(outCnt).ea = threeVirtualWk.ea
             outElement(outCnt).ra = threeVirtualWk.ra
             outElement(outCnt).bu = threeVirtualWk.bu
-            outElement(outCnt).ci = threeVirtualWk.ra * 2 * 3.141592653589 * (threeVirtualWk.ea - threeVirtualWk.sa) / (2 * 3.141592653589)
+            outElement(outCnt).ci = threeVirtualWk.ra * 2 * pi * (threeVirtualWk.ea - threeVirtualWk.sa) / (2 * pi)
             midPointWk = Cal.getmidPoint(threeVirtualWk.cx, threeVirtualWk.cy, threeVirtualWk.ra, threeVirtualWk.sa, threeVirtualWk.ea)
             outElement(outCnt).mx = midPointWk.X
             outElement(outCnt).my = midPointWk.Y
@@ -1525,7 +1525,7 @@ Module PolyTask
             collElement(collCnt).ea = outElement(no).ea
             collElement(collCnt).ra = outElement(no).ra
             collElement(collCnt).bu = outElement(no).bu
-            collElement(collCnt).ci = outElement(no).ra * 2 * 3.141592653589 * (outElement(no).ea - outElement(no).sa) / (2 * 3.141592653589)
+            collElement(collCnt).ci = outElement(no).ra * 2 * pi * (outElement(no).ea - outElement(no).sa) / (2 * pi)
 
             midPointWk = supportObj.getmidPoint(outElement(no).cx, outElement(no).cy, outElement(no).ra, outElement(no).sa, outElement(no).ea)
             collElement(collCnt).mx = midPointWk.X
@@ -1607,7 +1607,7 @@ Module PolyTask
             collElement(collCnt).ea = threeVirtualWk.ea
             collElement(collCnt).ra = threeVirtualWk.ra
             collElement(collCnt).bu = threeVirtualWk.bu
-            collElement(collCnt).ci = threeVirtualWk.ra * 2 * 3.141592653589 * (threeVirtualWk.ea - threeVirtualWk.sa) / (2 * 3.141592653589)
+            collElement(collCnt).ci = threeVirtualWk.ra * 2 * pi * (threeVirtualWk.ea - threeVirtualWk.sa) / (2 * pi)
             Dim convCal As New commonCalc.clsCommonCalc
             Dim pointwk As Module1.pointData
             pointwk = convCal.getmidPoint(threeVirtualWk.cx, threeVirtualWk.cy, threeVirtualWk.ra, threeVirtualWk.sa, threeVirtualWk.ea)

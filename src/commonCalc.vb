@@ -217,7 +217,7 @@ Module commonCalc
                 poleSutr(2).x = dxfElem(ec).cx - dxfElem(ec).ra
                 poleSutr(2).y = dxfElem(ec).cy
             End If
-            If dxfElem(ec).sa < 4.7123889803835 And dxfElem(ec).ea >= 4.7123889803835 Or dxfElem(ec).sa < -pi / 2 And dxfElem(ec).ea >= -pi / 2 Then
+            If dxfElem(ec).sa < 3 * pi / 2 And dxfElem(ec).ea >= 3 * pi / 2 Or dxfElem(ec).sa < -pi / 2 And dxfElem(ec).ea >= -pi / 2 Then
                 poleSutr(3).ex = True
                 poleSutr(3).x = dxfElem(ec).cx
                 poleSutr(3).y = dxfElem(ec).cy - dxfElem(ec).ra

@@ -472,7 +472,7 @@ Module mainRead
             dxfElem(ec).ey = dxfElem(ec).cy + dxfElem(ec).ra
             ' With ra = 1 each point carries a length of about 6.283, and that length counts
             ' toward the total length.
-            dxfElem(ec).le = dxfElem(ec).ra * 2 * 3.141592653589
+            dxfElem(ec).le = dxfElem(ec).ra * 2 * pi
             rLimAera = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
             dxfElem(ec).bx = rLimAera.bx
             dxfElem(ec).by = rLimAera.by
@@ -599,11 +599,11 @@ Module mainRead
                         cnt = cnt + 1
                         readline = dxfLines(cnt)
                         ' Angles are stored in radians.
-                        dxfElem(ec).sa = Val(readline) * 3.141592653589 / 180
+                        dxfElem(ec).sa = Val(readline) * pi / 180
                     Case 51
                         cnt = cnt + 1
                         readline = dxfLines(cnt)
-                        dxfElem(ec).ea = Val(readline) * 3.141592653589 / 180
+                        dxfElem(ec).ea = Val(readline) * pi / 180
                     Case 0
                         Exit Do
                     Case Else
@@ -614,29 +614,29 @@ Module mainRead
             Loop While Not cnt = (dxfLines.Length - 1)
             '開始角、終了角有無のチェック
             If dxfElem(ec).ea = 0 Then
-                dxfElem(ec).ea = 2 * 3.141592653589
+                dxfElem(ec).ea = 2 * pi
             End If
             ' These blocks run in order, and each sees the values left by the one before. Example:
             ' 300° to 60° passes the second block and becomes −60° to 60°, so the span crosses
             ' zero with sa below ea. −90° to −30° becomes 270° to 330°.
             If (dxfElem(ec).sa < 0 And dxfElem(ec).ea < 0) Then
                 If dxfElem(ec).sa < dxfElem(ec).ea Then
-                    dxfElem(ec).sa = dxfElem(ec).sa + 2 * 3.141592653589
-                    dxfElem(ec).ea = dxfElem(ec).ea + 2 * 3.141592653589
+                    dxfElem(ec).sa = dxfElem(ec).sa + 2 * pi
+                    dxfElem(ec).ea = dxfElem(ec).ea + 2 * pi
                 Else
                     dxfElem(ec).sa = dxfElem(ec).sa
-                    dxfElem(ec).ea = dxfElem(ec).ea + 2 * 3.141592653589
+                    dxfElem(ec).ea = dxfElem(ec).ea + 2 * pi
                 End If
             End If
             If (dxfElem(ec).sa >= 0 And dxfElem(ec).ea > 0) Then
                 If dxfElem(ec).sa > dxfElem(ec).ea Then
-                    dxfElem(ec).sa = dxfElem(ec).sa - 2 * 3.141592653589
+                    dxfElem(ec).sa = dxfElem(ec).sa - 2 * pi
                     dxfElem(ec).ea = dxfElem(ec).ea
                 End If
             End If
             If (dxfElem(ec).sa < 0 And dxfElem(ec).ea > 0) Then
-                If (dxfElem(ec).sa + 2 * 3.141592653589) < dxfElem(ec).ea Then
-                    dxfElem(ec).sa = dxfElem(ec).sa + 2 * 3.141592653589
+                If (dxfElem(ec).sa + 2 * pi) < dxfElem(ec).ea Then
+                    dxfElem(ec).sa = dxfElem(ec).sa + 2 * pi
                     dxfElem(ec).ea = dxfElem(ec).ea
                 Else
                     dxfElem(ec).sa = dxfElem(ec).sa
@@ -645,7 +645,7 @@ Module mainRead
             End If
             If (dxfElem(ec).sa >= 0 And dxfElem(ec).ea < 0) Then
                 dxfElem(ec).sa = dxfElem(ec).sa
-                dxfElem(ec).ea = dxfElem(ec).ea + 2 * 3.141592653589
+                dxfElem(ec).ea = dxfElem(ec).ea + 2 * pi
             End If
             ' sa and ea must lie between −2π and 2π here for zahyouX and zahyouY to reach a
             ' branch.
@@ -720,7 +720,7 @@ Module mainRead
             dxfElem(ec).ex = dxfElem(ec).cx + dxfElem(ec).ra
             dxfElem(ec).ey = dxfElem(ec).cy + dxfElem(ec).ra
             ' This is the circumference, e.g. ra = 5 gives about 31.416.
-            dxfElem(ec).le = dxfElem(ec).ra * 2 * 3.141592653589
+            dxfElem(ec).le = dxfElem(ec).ra * 2 * pi
             rLimAera = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
             dxfElem(ec).bx = rLimAera.bx
             dxfElem(ec).by = rLimAera.by
@@ -774,7 +774,7 @@ Module mainRead
             dxfElem(ec).sy = dxfElem(ec).cy - dxfElem(ec).ra
             dxfElem(ec).ex = dxfElem(ec).cx + dxfElem(ec).ra
             dxfElem(ec).ey = dxfElem(ec).cy + dxfElem(ec).ra
-            dxfElem(ec).le = dxfElem(ec).ra * 2 * 3.141592653589
+            dxfElem(ec).le = dxfElem(ec).ra * 2 * pi
             rLimAera = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
             dxfElem(ec).bx = rLimAera.bx
             dxfElem(ec).by = rLimAera.by
@@ -868,10 +868,10 @@ Module mainRead
                         dxfElem(ec).ra = Val(readline)
                     Case 50
                         readline = LineInput(fileNo)
-                        dxfElem(ec).sa = Val(readline) * 3.141592653589 / 180
+                        dxfElem(ec).sa = Val(readline) * pi / 180
                     Case 51
                         readline = LineInput(fileNo)
-                        dxfElem(ec).ea = Val(readline) * 3.141592653589 / 180
+                        dxfElem(ec).ea = Val(readline) * pi / 180
                     Case 0
                         Exit Do
                     Case Else
@@ -880,26 +880,26 @@ Module mainRead
             Loop While Not EOF(fileNo)
             '開始角、終了角有無のチェック
             If dxfElem(ec).ea = 0 Then
-                dxfElem(ec).ea = 2 * 3.141592653589
+                dxfElem(ec).ea = 2 * pi
             End If
             If (dxfElem(ec).sa < 0 And dxfElem(ec).ea < 0) Then
                 If dxfElem(ec).sa < dxfElem(ec).ea Then
-                    dxfElem(ec).sa = dxfElem(ec).sa + 2 * 3.141592653589
-                    dxfElem(ec).ea = dxfElem(ec).ea + 2 * 3.141592653589
+                    dxfElem(ec).sa = dxfElem(ec).sa + 2 * pi
+                    dxfElem(ec).ea = dxfElem(ec).ea + 2 * pi
                 Else
                     dxfElem(ec).sa = dxfElem(ec).sa
-                    dxfElem(ec).ea = dxfElem(ec).ea + 2 * 3.141592653589
+                    dxfElem(ec).ea = dxfElem(ec).ea + 2 * pi
                 End If
             End If
             If (dxfElem(ec).sa >= 0 And dxfElem(ec).ea > 0) Then
                 If dxfElem(ec).sa > dxfElem(ec).ea Then
-                    dxfElem(ec).sa = dxfElem(ec).sa - 2 * 3.141592653589
+                    dxfElem(ec).sa = dxfElem(ec).sa - 2 * pi
                     dxfElem(ec).ea = dxfElem(ec).ea
                 End If
             End If
             If (dxfElem(ec).sa < 0 And dxfElem(ec).ea > 0) Then
-                If (dxfElem(ec).sa + 2 * 3.141592653589) < dxfElem(ec).ea Then
-                    dxfElem(ec).sa = dxfElem(ec).sa + 2 * 3.141592653589
+                If (dxfElem(ec).sa + 2 * pi) < dxfElem(ec).ea Then
+                    dxfElem(ec).sa = dxfElem(ec).sa + 2 * pi
                     dxfElem(ec).ea = dxfElem(ec).ea
                 Else
                     dxfElem(ec).sa = dxfElem(ec).sa
@@ -908,7 +908,7 @@ Module mainRead
             End If
             If (dxfElem(ec).sa >= 0 And dxfElem(ec).ea < 0) Then
                 dxfElem(ec).sa = dxfElem(ec).sa
-                dxfElem(ec).ea = dxfElem(ec).ea + 2 * 3.141592653589
+                dxfElem(ec).ea = dxfElem(ec).ea + 2 * pi
             End If
 
             dxfElem(ec).sx = zahyouX(dxfElem(ec).sa, dxfElem(ec).ra, dxfElem(ec).cx)
@@ -967,7 +967,7 @@ Module mainRead
             dxfElem(ec).sy = dxfElem(ec).cy - dxfElem(ec).ra
             dxfElem(ec).ex = dxfElem(ec).cx + dxfElem(ec).ra
             dxfElem(ec).ey = dxfElem(ec).cy + dxfElem(ec).ra
-            dxfElem(ec).le = dxfElem(ec).ra * 2 * 3.141592653589
+            dxfElem(ec).le = dxfElem(ec).ra * 2 * pi
             rLimAera = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
             dxfElem(ec).bx = rLimAera.bx
             dxfElem(ec).by = rLimAera.by
@@ -988,19 +988,19 @@ Module mainRead
         ''' stays 0.
         ''' </summary>
         Private Function zahyouX(ByVal Kakudo As Double, ByVal Hankei As Double, ByVal centerX As Double) As Double
-            If Kakudo < 0 Then Kakudo = (2 * 3.141592653589) + Kakudo
-            If (Kakudo >= 0) And (Kakudo < (3.141592653589 / 2)) Then
+            If Kakudo < 0 Then Kakudo = (2 * pi) + Kakudo
+            If (Kakudo >= 0) And (Kakudo < (pi / 2)) Then
                 zahyouX = centerX + Hankei * Math.Cos(Kakudo)
-            ElseIf Kakudo = 3.141592653589 / 2 Then
+            ElseIf Kakudo = pi / 2 Then
                 zahyouX = centerX
-            ElseIf (Kakudo > (3.141592653589 / 2)) And (Kakudo < (3.141592653589)) Then
-                zahyouX = centerX - Hankei * Math.Sin(Kakudo - (3.141592653589 / 2))
-            ElseIf (Kakudo >= (3.141592653589)) And (Kakudo < (3 * 3.141592653589) / 2) Then
-                zahyouX = centerX - Hankei * Math.Cos(Kakudo - (3.141592653589))
-            ElseIf Kakudo = (3 * 3.141592653589) / 2 Then
+            ElseIf (Kakudo > (pi / 2)) And (Kakudo < (pi)) Then
+                zahyouX = centerX - Hankei * Math.Sin(Kakudo - (pi / 2))
+            ElseIf (Kakudo >= (pi)) And (Kakudo < (3 * pi) / 2) Then
+                zahyouX = centerX - Hankei * Math.Cos(Kakudo - (pi))
+            ElseIf Kakudo = (3 * pi) / 2 Then
                 zahyouX = centerX
-            ElseIf (Kakudo > (3 * 3.141592653589) / 2) And (Kakudo <= (2 * 3.141592653589)) Then
-                zahyouX = centerX + Hankei * Math.Sin(Kakudo - (3 * 3.141592653589) / 2)
+            ElseIf (Kakudo > (3 * pi) / 2) And (Kakudo <= (2 * pi)) Then
+                zahyouX = centerX + Hankei * Math.Sin(Kakudo - (3 * pi) / 2)
             End If
         End Function
 
@@ -1009,19 +1009,19 @@ Module mainRead
         ''' range as zahyouX.
         ''' </summary>
         Private Function zahyouY(ByVal Kakudo As Double, ByVal Hankei As Double, ByVal centerY As Double) As Double
-            If Kakudo < 0 Then Kakudo = (2 * 3.141592653589) + Kakudo
-            If (Kakudo >= 0) And (Kakudo < 3.141592653589 / 2) Then
+            If Kakudo < 0 Then Kakudo = (2 * pi) + Kakudo
+            If (Kakudo >= 0) And (Kakudo < pi / 2) Then
                 zahyouY = centerY + (Hankei * Math.Sin(Kakudo))
-            ElseIf Kakudo = 3.141592653589 / 2 Then
+            ElseIf Kakudo = pi / 2 Then
                 zahyouY = centerY + Hankei
-            ElseIf ((Kakudo > (3.141592653589 / 2)) And (Kakudo < 3.141592653589)) Then
-                zahyouY = centerY + Hankei * Math.Cos(Kakudo - (3.141592653589 / 2))
-            ElseIf ((Kakudo >= 3.141592653589) And (Kakudo < ((3 * 3.141592653589) / 2))) Then
-                zahyouY = centerY - Hankei * Math.Sin(Kakudo - 3.141592653589)
-            ElseIf Kakudo = ((3 * 3.141592653589) / 2) Then
+            ElseIf ((Kakudo > (pi / 2)) And (Kakudo < pi)) Then
+                zahyouY = centerY + Hankei * Math.Cos(Kakudo - (pi / 2))
+            ElseIf ((Kakudo >= pi) And (Kakudo < ((3 * pi) / 2))) Then
+                zahyouY = centerY - Hankei * Math.Sin(Kakudo - pi)
+            ElseIf Kakudo = ((3 * pi) / 2) Then
                 zahyouY = centerY - Hankei
-            ElseIf ((Kakudo > ((3 * 3.141592653589) / 2)) And (Kakudo <= 2 * 3.141592653589)) Then
-                zahyouY = centerY - Hankei * Math.Cos(Kakudo - ((3 * 3.141592653589) / 2))
+            ElseIf ((Kakudo > ((3 * pi) / 2)) And (Kakudo <= 2 * pi)) Then
+                zahyouY = centerY - Hankei * Math.Cos(Kakudo - ((3 * pi) / 2))
             End If
         End Function
 
