@@ -15,14 +15,12 @@ Public Class Form5
 
     Private Function readFile(ByVal fileName As String) As String()
 
-        Dim fn As String = fileName
-
-        If fileExist(fn) = True Then
+        If fileExist(fileName) = True Then
             'ファイルが存在する場合
             Dim enc As System.Text.Encoding = _
             System.Text.Encoding.GetEncoding(932)
             ' Code page 932 is Shift-JIS, the encoding used for every write to folder.dat.
-            Return System.IO.File.ReadAllLines(fn, enc)
+            Return System.IO.File.ReadAllLines(fileName, enc)
         Else
             'ファイルが存在しない場合
             Return Nothing

@@ -93,7 +93,7 @@ Module PolyTask
             Static wpolCont As polCont
             ' oneMore starts each polyline from the setting and is set by a bulge seen in it. Either
             ' sends the polyline the direct route.
-            Static oneMore As Object = False
+            Static oneMore As Boolean = False
             Dim speedMode As Boolean
             convInfo.ra = 0.3
             convInfo.of = 0.5
@@ -183,9 +183,8 @@ Module PolyTask
             Dim someVal As Double
             Static wpolCont As polCont
             ' oneMore starts each polyline from the setting and is set by a bulge seen in it.
-            Static oneMore As Object = False
+            Static oneMore As Boolean = False
             Dim speedMode As Boolean
-            Dim GFO As modFile.clsFiler
 
             filecol = filecol + 1
             convInfo.ra = 0.3
@@ -225,7 +224,6 @@ Module PolyTask
                             If oneMore = False And wpolCont.ef = True Then
                                 makeElement()
                                 Call getElement2()
-                                GFO = New modFile.clsFiler
                                 Kukei()
                                 Call writePolyline()
                                 ReDim polyElement(3000)
@@ -370,8 +368,8 @@ Module PolyTask
             Dim twoVirtual As threePntData
             Dim ccnt As Integer
             Dim [conSt] As New threePoint.clsThreePoint
-            Dim DX As Object = New DxfConv.clsDxfConv
-            Dim CC As Object = New commonCalc.clsCommonCalc
+            Dim DX As New DxfConv.clsDxfConv
+            Dim CC As New commonCalc.clsCommonCalc
             Dim vera2 As Double
             Dim vera1 As Double
             ' Two vertices have no third point for a circle, so they become one straight line. A
@@ -582,7 +580,6 @@ Module PolyTask
             Dim indefiner As Single = 0.2
             Dim ratio As Single = 1.0
             Dim avAve As Double
-            Dim sypo As New TwoPoint.clsTwoPoint
             Dim Cal As New commonCalc.clsCommonCalc
 
             Dim ref_length As Single = 0.2
@@ -668,7 +665,6 @@ Module PolyTask
             Dim cctCnt As Integer
             Dim sbCcnt As Integer
             Dim avAve As Double
-            Dim sypo As New TwoPoint.clsTwoPoint
             Dim SM As New commonCalc.clsCommonCalc
             Dim subc As Double
             ' With cnt at 0 the loop never runs, and outElement stays empty.
@@ -762,7 +758,6 @@ Module PolyTask
         Private Sub Kukei()
             Dim vCircum As Double
 
-            Dim abpo As New TwoPoint.clsTwoPoint
             Dim SM As New commonCalc.clsCommonCalc
             Dim [conSt] As New threePoint.clsThreePoint
             Dim subcirc As Double
@@ -872,7 +867,6 @@ Module PolyTask
         Private Sub Kukei2()
             Dim vCircum As Double
 
-            Dim thre12 As New TwoPoint.clsTwoPoint
             Dim SM As New commonCalc.clsCommonCalc
             Dim [conSt] As New threePoint.clsThreePoint
             Dim supportVal() As pointInfo
@@ -967,7 +961,6 @@ Module PolyTask
 
         Private Sub addElm3()
             Dim ccnt As Short
-            Dim DX As New DxfConv.clsDxfConv
             Dim CC As New commonCalc.clsCommonCalc
             Dim midPointWk As Module1.pointData
             Dim wrPntW As Module1.rectPoint
@@ -1054,7 +1047,6 @@ Module PolyTask
         ''' </summary>
         Private Sub addElm2()
             Dim ccnt As Short
-            Dim DX As New DxfConv.clsDxfConv
             Dim CC As New commonCalc.clsCommonCalc
             Dim midPointWk As Module1.pointData
             Dim wrPntW As Module1.rectPoint
@@ -1142,7 +1134,6 @@ Module PolyTask
         ''' </summary>
         Private Sub addElm()
             Dim ccnt As Short
-            Dim DX As New DxfConv.clsDxfConv
             Dim CC As New commonCalc.clsCommonCalc
             Dim midPointWk As Module1.pointData
             Dim wrPntW As Module1.rectPoint
@@ -1447,7 +1438,6 @@ Module PolyTask
         Private Sub collectElement()
             Dim ccnt As Integer
             Dim colCnt As Integer
-            Dim colTwo As New TwoPoint.clsTwoPoint
             Dim oneShoot As Double
             Dim lastData As Integer
             Dim n As Integer

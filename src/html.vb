@@ -179,7 +179,7 @@ Module html
 		''' open. Only writeEnd writes to fileName.
 		''' </summary>
 		Private Sub writeHeder(ByVal fileName As String, ByVal titleStr As String)
-			Dim al As Object ' "
+			Dim al As String ' "
 			al = """"
 			writeStr = "<!DOCTYPE HTML PUBLIC " & al & "-//W3C//DTD HTML 4.01 Transitional//EN" & al & ">" & vbCrLf
 			writeStr = writeStr & "<HTML>" & vbCrLf
@@ -203,7 +203,7 @@ Module html
 		''' Appends one thumbnail cell. When rowEnd is True the cell gets no width attribute.
 		''' </summary>
 		Private Sub writeTD(ByVal fileName As String, ByVal fileIndex As Short, ByVal rowEnd As Boolean)
-			Dim al As Object ' "
+			Dim al As String ' "
 			Dim textHeight As String
 			Dim imgFileName As String
 			Dim kancolNo As Short
@@ -292,7 +292,7 @@ Module html
 			Dim kancolNo As Short
 			Dim textHeight As String
 			Dim i As Short
-			Dim al As Object ' "
+			Dim al As String ' "
 			kancolNo = GetSetting("DXF_Retriever", "output", "colval", 10)
 			textHeight = Trim(Str((100 - 100 Mod kancolNo) / kancolNo)) & "%"
 

@@ -41,8 +41,6 @@ Module mainRead
             Dim i As Short
             Dim elmKind As Double
             Dim enc As System.Text.Encoding
-            Dim enc932 As System.Text.Encoding
-            Dim fname As String
             Dim aLine As String
             '要素の初期化
             dxfElem = Nothing
@@ -52,13 +50,11 @@ Module mainRead
             ' ec counts the filled entries of dxfElem. Every reader writes at dxfElem(ec) and then
             ' increments it.
             ec = 0
-            'ファイルを読み込むファイル名
-            Dim fileName As String = myfileName
             'Shift JISで読み込む
             enc = System.Text.Encoding.GetEncoding(932)
             ' Reads the whole file as Shift JIS (code page 932) in one go. Every reader below
             ' indexes into dxfLines.
-            dxfLines = System.IO.File.ReadAllLines(fileName, enc)
+            dxfLines = System.IO.File.ReadAllLines(myfileName, enc)
             'ポリライン用クラス
             Dim pTask As New PolyTask.clsPolyTask
             '要素の空き確保（100）
@@ -129,8 +125,6 @@ Module mainRead
 
             elemSoat(elemData)
 
-            fname = ".\text.txt"
-            enc932 = System.Text.Encoding.GetEncoding(932)
             'read PointsData
             If Not (pointDia Is Nothing) Then
                 ' The last group is written after the loop, so the line has no trailing comma.
@@ -331,7 +325,6 @@ Module mainRead
         Public Function calcRaito() As Single
 
             Dim ratio, ir, iv As Single
-            Dim ub As Long
             Dim rLimAera As limAeraElm
             Dim cComp As commonCalc.clsCommonCalc
             '外形寸法算出
@@ -500,7 +493,6 @@ Module mainRead
             Dim readline As String
             Dim rLimAera As rectPoint
             Dim cComp As commonCalc.clsCommonCalc
-            Const ModuleName As String = "ReadLine"
             cnt = filecol + 1
             Do
                 readline = dxfLines(cnt)
@@ -794,7 +786,6 @@ Module mainRead
             Dim readline As String
             Dim rLimAera As rectPoint
             Dim cComp As commonCalc.clsCommonCalc
-            Const ModuleName As String = "ReadLine"
             Do
                 readline = LineInput(fileNo)
                 dxfElem(ec).fi = 1

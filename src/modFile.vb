@@ -53,8 +53,7 @@ Module modFile
 
         Public Function folderExist(ByVal folderName As String) As Boolean
 
-            Dim folder As String = folderName
-            If System.IO.Directory.Exists(folder) Then
+            If System.IO.Directory.Exists(folderName) Then
                 folderExist = True
             Else
                 folderExist = False
@@ -299,7 +298,6 @@ Module modFile
         Public Function numberReplace(ByVal nameStr As String) As Long
             Dim i As Short
             Dim tmpString As String
-            Dim chgLong As Long
             Dim jugeNameString As String
 
             jugeNameString = StrConv(nameStr, vbNarrow)
@@ -311,8 +309,7 @@ Module modFile
                 End If
             Next
 
-            chgLong = Val(tmpString)
-            Return chgLong
+            Return Val(tmpString)
 
         End Function
 
