@@ -10,10 +10,10 @@ Public Class clsArrangement
 
 
     ' コンストラクタ
-    Public Sub New(ByVal text1 As String, ByVal num1 As Single, ByVal num2 As Short)
-        elmKind = text1
-        elmLenght = num1
-        elmColor = num2
+    Public Sub New(ByVal kind As String, ByVal length As Single, ByVal color As Short)
+        elmKind = kind
+        elmLenght = length
+        elmColor = color
 
     End Sub
 

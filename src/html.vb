@@ -14,34 +14,34 @@ Module html
 		''' entries whose fg is True get a cell. Each page holds rows times columns cells.
 		''' </summary>
 		Function htmlOut(ByVal folderPath As String, ByVal makeFlg As Boolean) As Integer
-			Dim vnum1 As Integer
-			Dim num1, num2, num3 As Short
-			Dim text1 As String
+			Dim pageNo As Integer
+			Dim rowCount, colCount, nameDigits As Short
+			Dim outFolderName As String
 			Dim intCnt As Integer
 			Dim ctrlSwitch As Boolean
 			Dim viewFlg As Boolean
-            Dim num4 As Short
+            Dim cellCnt As Short
 			Dim TDclip As Short
 			Dim fileSpec As String
-            Dim blackFlg As Boolean
+            Dim rowEnd As Boolean
             Dim intHtmlName As String
             ' HTML Row Start -Set-
-            num1 = GetSetting("DXF_Retriever", "output", "rowval", 10)
+            rowCount = GetSetting("DXF_Retriever", "output", "rowval", 10)
             ' HTML Col Start -Set-
-            num2 = GetSetting("DXF_Retriever", "output", "colval", 10)
+            colCount = GetSetting("DXF_Retriever", "output", "colval", 10)
             ' フォルダ名の設定
-            text1 = GetSetting("DXF_Retriever", "output", "filename", "Output")
+            outFolderName = GetSetting("DXF_Retriever", "output", "filename", "Output")
             ' ファイル名の設定
-            num3 = GetSetting("DXF_Retriever", "output", "fileval", 5)
-            ' num4 counts the cells written across all pages and is never reset, so page and row
+            nameDigits = GetSetting("DXF_Retriever", "output", "fileval", 5)
+            ' cellCnt counts the cells written across all pages and is never reset, so page and row
             ' breaks are tested against its running total.
-            num4 = 0
+            cellCnt = 0
             ' 対象ファイル数が０なら帰る
             If fileCnt < 1 Then Exit Function
 
             '----  create mode ----
             ctrlSwitch = False
-            blackFlg = False
+            rowEnd = False
             fileSpec = ""
             ' DXF_Data pages are listed in datum.dat. DXF_View pages are not.
             If makeFlg = True Then
@@ -49,7 +49,7 @@ Module html
             Else
                 fileSpec = "DXF_View"
             End If
-            intHtmlName = folderPath & fileSpec & numberTrim(CShort(vnum1 + 1), num3) & ".html"
+            intHtmlName = folderPath & fileSpec & numberTrim(CShort(pageNo + 1), nameDigits) & ".html"
             viewFlg = GetSetting("DXF_Retriever", "output", "viewmode", True)
             ' View pages are always built. Data pages are built only when the viewmode setting is
             ' on.
@@ -60,82 +60,82 @@ Module html
             End If
             For intCnt = 0 To fileCnt - 1
 
-                If num4 = 0 And fileExpress(intCnt).fg = True Then
-                    vnum1 = vnum1 + 1
+                If cellCnt = 0 And fileExpress(intCnt).fg = True Then
+                    pageNo = pageNo + 1
                     If makeFlg = True Then
-                        addHtlmfile(folderPath & text1 & "\datum.dat", intHtmlName)
+                        addHtlmfile(folderPath & outFolderName & "\datum.dat", intHtmlName)
                     End If
-                    writeHeder(intHtmlName, fileSpec & numberTrim(CShort(vnum1), num3))
-                    blackFlg = False
-                ElseIf ((num4 + 1) Mod (CShort(num1 * num2))) = 0 And fileExpress(intCnt).fg = True Then
+                    writeHeder(intHtmlName, fileSpec & numberTrim(CShort(pageNo), nameDigits))
+                    rowEnd = False
+                ElseIf ((cellCnt + 1) Mod (rowCount * colCount)) = 0 And fileExpress(intCnt).fg = True Then
                     ' With one column every cell after a page's first starts its own row.
-                    If num2 = 1 Then
+                    If colCount = 1 Then
                         writecellEnd(intHtmlName)
-                        blackFlg = True
+                        rowEnd = True
                     End If
                     ' No page is begun after the last shown file.
                     If Array.FindIndex(fileExpress, intCnt + 1, fileCnt - 1 - intCnt, Function(f As fileElms) f.fg) < 0 Then
                         htmlOut = htmlOut + 1
-                        writeTD(intHtmlName, intCnt, blackFlg)
+                        writeTD(intHtmlName, intCnt, rowEnd)
                         writeEnd(intHtmlName)
                         Exit For
                     End If
                     htmlOut = htmlOut + 1
-                    writeTD(intHtmlName, intCnt, blackFlg)
-                    num4 = num4 + 1
+                    writeTD(intHtmlName, intCnt, rowEnd)
+                    cellCnt = cellCnt + 1
                     ' Tells the step at the bottom of the loop that this file's cell is already
                     ' written.
                     ctrlSwitch = True
                     writeEnd(intHtmlName)
-                    vnum1 = vnum1 + 1
-                    intHtmlName = folderPath & fileSpec & numberTrim(CShort(vnum1), num3) & ".html"
+                    pageNo = pageNo + 1
+                    intHtmlName = folderPath & fileSpec & numberTrim(CShort(pageNo), nameDigits) & ".html"
                     If makeFlg = True Then
-                        addHtlmfile(folderPath & text1 & "\datum.dat", intHtmlName)
+                        addHtlmfile(folderPath & outFolderName & "\datum.dat", intHtmlName)
                     End If
-                    writeHeder(intHtmlName, fileSpec & numberTrim(CShort(vnum1), num3))
-                    blackFlg = False
-                ElseIf (num4 + 1) Mod num2 = 0 And fileExpress(intCnt).fg = True Then
+                    writeHeder(intHtmlName, fileSpec & numberTrim(CShort(pageNo), nameDigits))
+                    rowEnd = False
+                ElseIf (cellCnt + 1) Mod colCount = 0 And fileExpress(intCnt).fg = True Then
                     ' With one column only the row break is written here. The cell itself is added
                     ' by the step at the bottom of the loop.
-                    If num2 = 1 Then
+                    If colCount = 1 Then
                         writecellEnd(intHtmlName)
-                        blackFlg = True
+                        rowEnd = True
                     Else
                         If Array.FindIndex(fileExpress, intCnt + 1, fileCnt - 1 - intCnt, Function(f As fileElms) f.fg) < 0 Then
                             htmlOut = htmlOut + 1
-                            writeTD(intHtmlName, intCnt, blackFlg)
-                            num4 = num4 + 1
+                            writeTD(intHtmlName, intCnt, rowEnd)
+                            cellCnt = cellCnt + 1
                             ctrlSwitch = True
                             writecellEnd(intHtmlName)
-                            blackFlg = True
+                            rowEnd = True
                             writeEnd(intHtmlName)
                             Exit For
                         End If
                         htmlOut = htmlOut + 1
-                        writeTD(intHtmlName, intCnt, blackFlg)
-                        num4 = num4 + 1
+                        writeTD(intHtmlName, intCnt, rowEnd)
+                        cellCnt = cellCnt + 1
                         ctrlSwitch = True
                         writecellEnd(intHtmlName)
                         ' Cells after the first row are written without a width attribute.
-                        blackFlg = True
+                        rowEnd = True
                     End If
                 ElseIf intCnt = fileCnt - 1 Then
                     If fileExpress(intCnt).fg = True Then
                         htmlOut = htmlOut + 1
-                        writeTD(intHtmlName, intCnt, blackFlg)
-                        num4 = num4 + 1
+                        writeTD(intHtmlName, intCnt, rowEnd)
+                        cellCnt = cellCnt + 1
                     End If
                     ' Blank cells needed to fill the last row. With 10 columns, 23 cells gives 7
                     ' blanks, and 30 cells gives 10, which becomes 0.
-                    TDclip = num2 - (num4 Mod num2)
-                    If TDclip = num2 Then
+                    TDclip = colCount - (cellCnt Mod colCount)
+                    If TDclip = colCount Then
                         TDclip = 0
                     End If
                     If TDclip <> 0 Then
-                        writeBlankcell(intHtmlName, TDclip, blackFlg)
+                        writeBlankcell(intHtmlName, TDclip, rowEnd)
                     End If
                     ' No page file is written when no cell was written.
-                    If num4 > 0 Then
+                    If cellCnt > 0 Then
                         writeEnd(intHtmlName)
                     End If
                     Exit For
@@ -144,15 +144,15 @@ Module html
                 ' Writes the cell for every shown file that no branch above has already written.
                 If ctrlSwitch = False And fileExpress(intCnt).fg = True Then
                     htmlOut = htmlOut + 1
-                    writeTD(intHtmlName, intCnt, blackFlg)
-                    num4 = num4 + 1
+                    writeTD(intHtmlName, intCnt, rowEnd)
+                    cellCnt = cellCnt + 1
                     If intCnt = fileCnt - 1 Then
-                        TDclip = num2 - (num4 Mod num2)
-                        If TDclip = num2 Then
+                        TDclip = colCount - (cellCnt Mod colCount)
+                        If TDclip = colCount Then
                             TDclip = 0
                         End If
                         If TDclip <> 0 Then
-                            writeBlankcell(intHtmlName, TDclip, blackFlg)
+                            writeBlankcell(intHtmlName, TDclip, rowEnd)
                         End If
                         writeEnd(intHtmlName)
                     End If
@@ -204,14 +204,14 @@ Module html
 		''' </summary>
 		Private Sub writeTD(ByVal fileName As String, ByVal fileIndex As Short, ByVal rowEnd As Boolean)
 			Dim al As String ' "
-			Dim textHeight As String
+			Dim cellWidth As String
 			Dim imgFileName As String
 			Dim kancolNo As Short
 			Dim viewIdName As String
 			Dim sizeVar As String
 			Dim graphKind As Short
-			Dim netSize As String
-			Dim sVar As String
+			Dim imgPath As String
+			Dim updateTime As String
 			Dim graphLenght As String
 			Dim getID As String
 			Dim enthum As String
@@ -244,23 +244,23 @@ Module html
             sizeVar = Str(xsz) & "mm *" & Str(ysz) & "mm"
 
 			graphLenght = fileExpress(fileIndex).al & "mm"
-			sVar = fileExpress(fileIndex).wt
+			updateTime = fileExpress(fileIndex).wt
 			al = """"
 			kancolNo = GetSetting("DXF_Retriever", "output", "colval", 10)
 			' Removing the remainder first makes the division exact, so no decimals appear: 3
 			' columns gives 99/3 = "33%", and 7 gives "14%". colval must not be 0, or Mod throws
 			' DivideByZeroException.
-			textHeight = Trim(Str((100 - 100 Mod kancolNo) / kancolNo)) & "%"
+			cellWidth = Trim(Str((100 - 100 Mod kancolNo) / kancolNo)) & "%"
 			viewIdName = GetSetting("DXF_Retriever", "output", "filename", "Output")
 			' The image path is relative to the folder that holds the page.
-			netSize = "./" & viewIdName & "/" & imgFileName
+			imgPath = "./" & viewIdName & "/" & imgFileName
 			'See#5970 表示は画像元ファイル名ではなくサムネイル名に変更
 			enthum = cls1.extentionRep(fileExpress(fileIndex).fn, "")
             Dim widthSize As Short = GetSetting("DXF_Retriever", "output", "x_size", 200)
-            Dim depthSize As Short = GetSetting("DXF_Retriever", "output", "y_size", 150)
+            Dim heightSize As Short = GetSetting("DXF_Retriever", "output", "y_size", 150)
 
 			If rowEnd = False Then
-                writeStr = writeStr & "<TD align=" & al & "center" & al & " width=" & al & textHeight & al & ">"
+                writeStr = writeStr & "<TD align=" & al & "center" & al & " width=" & al & cellWidth & al & ">"
 			Else
 				writeStr = writeStr & "<TD align=" & al & "center" & al & ">" & vbCrLf
 			End If
@@ -269,11 +269,11 @@ Module html
 				writeStr = writeStr & "<FONT color=" & al & "#009933" & al & ">" & enthum & "</FONT>" & "<BR>"
 			End If
             ' The link target is the drawing's file name, relative to the page.
-            writeStr = writeStr & "<A href=" & al & fileExpress(fileIndex).fn & al & "><IMG src=" & al & netSize & al & " width=" & al & Trim(Str(widthSize)) & al & " height=" & al & Trim(Str(depthSize)) & al & " border=" & al & "0" & al & "></A>" & "<BR>" & vbCrLf
+            writeStr = writeStr & "<A href=" & al & fileExpress(fileIndex).fn & al & "><IMG src=" & al & imgPath & al & " width=" & al & Trim(Str(widthSize)) & al & " height=" & al & Trim(Str(heightSize)) & al & " border=" & al & "0" & al & "></A>" & "<BR>" & vbCrLf
 			writeStr = writeStr & ""
 			
 			If intwrite = True Then
-				writeStr = writeStr & "<NOBR>更新時間 : " & sVar & "</NOBR>" & "<BR>"
+				writeStr = writeStr & "<NOBR>更新時間 : " & updateTime & "</NOBR>" & "<BR>"
 			End If
 			
 			If sizewrite = True Then
@@ -290,17 +290,17 @@ Module html
 		
 		Private Sub writeBlankcell(ByVal fileName As String, ByVal loopCnt As Short, ByVal rowEnd As Boolean)
 			Dim kancolNo As Short
-			Dim textHeight As String
+			Dim cellWidth As String
 			Dim i As Short
 			Dim al As String ' "
 			kancolNo = GetSetting("DXF_Retriever", "output", "colval", 10)
-			textHeight = Trim(Str((100 - 100 Mod kancolNo) / kancolNo)) & "%"
+			cellWidth = Trim(Str((100 - 100 Mod kancolNo) / kancolNo)) & "%"
 
 			al = """"
 			For i = 1 To loopCnt
 				If rowEnd = False Then
 					' The &nbsp; keeps the padding cells from being empty.
-					writeStr = writeStr & "<TD align=" & al & "center" & al & " width=" & al & textHeight & al & ">" & "&nbsp;" & "</TD>"
+					writeStr = writeStr & "<TD align=" & al & "center" & al & " width=" & al & cellWidth & al & ">" & "&nbsp;" & "</TD>"
                 Else
 					writeStr = writeStr & "<TD>" & "&nbsp;" & "</TD>"
 				End If
@@ -320,7 +320,7 @@ Module html
 			writeStr = writeStr & "</TR></TBODY></TABLE>"
 			writeStr = writeStr & "</BODY></HTML>"
 			
-			Dim fileList As Object
+			Dim browser As Object
             'ファイルを出力します。
             Dim sw As New System.IO.StreamWriter(fileName, False, System.Text.Encoding.Default)
             sw.Write(writeStr)
@@ -329,9 +329,9 @@ Module html
 
             ' Every finished page opens in a new Internet Explorer window through late-bound COM,
             ' which needs Option Strict Off.
-            fileList = CreateObject("InternetExplorer.Application")
-			fileList.Visible = True
-			fileList.Navigate2(fileName)
+            browser = CreateObject("InternetExplorer.Application")
+			browser.Visible = True
+			browser.Navigate2(fileName)
 			
 		End Sub
 		
