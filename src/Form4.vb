@@ -70,7 +70,7 @@ Public Class Form4
     ''' </summary>
     Public Sub sortFiles(ByVal sortMethod As Boolean, ByVal updownMethod As Boolean)
         Dim cFiler As New modFile.clsFiler
-        cFiler.fileSoter(sortMethod, updownMethod)
+        cFiler.fileSorter(sortMethod, updownMethod)
         showList()
     End Sub
 
@@ -111,7 +111,7 @@ Public Class Form4
         Dim objPen As Pen
         Dim k As Integer
 
-        cGraph.redSetting()
+        cGraph.readSetting()
         hdc.Clear(Form2.showBack(GetSetting("DXF_Retriever", "graph", "backcolor", 0)))
         For k = 0 To ec - 1
             pen = cGraph.indicPen(k)

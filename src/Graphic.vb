@@ -18,7 +18,7 @@ Module Graphic
         ''' space in front of positive numbers, and Trim removes it. Slots 0 to 6 default to slot
         ''' number, colour code and width 1. Slot 7 is the fallback pen, so it has its own defaults.
         ''' </summary>
-        Public Sub redSetting()
+        Public Sub readSetting()
             Dim cn As Short
             For cn = 0 To 7
                 If cn = 7 Then
@@ -63,12 +63,12 @@ Module Graphic
         ''' Returns the first installed encoder with the given MIME type, or Nothing when none
         ''' matches.
         ''' </summary>
-        Private Shared Function GetEncoderInfo(ByVal mineType As String) As System.Drawing.Imaging.ImageCodecInfo
+        Private Shared Function GetEncoderInfo(ByVal mimeType As String) As System.Drawing.Imaging.ImageCodecInfo
             Dim j As Integer
             Dim encoders As System.Drawing.Imaging.ImageCodecInfo()
             encoders = System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders()
             For j = 0 To encoders.Length() - 1 Step 1
-                If (encoders(j).MimeType = mineType) Then
+                If (encoders(j).MimeType = mimeType) Then
                     Return encoders(j)
                 End If
             Next j

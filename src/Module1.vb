@@ -54,7 +54,7 @@ Module Module1
     End Structure
 
     ''' <summary>
-    ''' The drawing area: wi and hi its size, re the scale and mx, my the offsets calcRaito sets.
+    ''' The drawing area: wi and hi its size, re the scale and mx, my the offsets calcRatio sets.
     ''' </summary>
     Public Structure picArea
         Dim wi, hi, re, mx, my As Single

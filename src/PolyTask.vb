@@ -1643,7 +1643,7 @@ Module PolyTask
             End If
         End Sub
 
-        Private Sub makeARC(ByVal centerX As Double, ByVal centerY As Double, ByVal redius As Double, ByVal firstAngle As Double, ByVal secondAngle As Double)
+        Private Sub makeARC(ByVal centerX As Double, ByVal centerY As Double, ByVal radius As Double, ByVal firstAngle As Double, ByVal secondAngle As Double)
 
             ' Only an exact 0 and 360, in either order, make a CIRCLE, which carries no angle
             ' codes. Any other pair, such as 0 and 359.999, is written as an ARC with codes 50 and
@@ -1661,7 +1661,7 @@ Module PolyTask
                 lastElement(9, hndCnt) = " 20"
                 lastElement(10, hndCnt) = makeUniform(centerY)
                 lastElement(11, hndCnt) = " 40"
-                lastElement(12, hndCnt) = makeUniform(redius)
+                lastElement(12, hndCnt) = makeUniform(radius)
                 lastElement(13, hndCnt) = ""
                 lastElement(14, hndCnt) = ""
                 lastElement(15, hndCnt) = ""
@@ -1681,7 +1681,7 @@ Module PolyTask
                 lastElement(9, hndCnt) = " 20"
                 lastElement(10, hndCnt) = makeUniform(centerY)
                 lastElement(11, hndCnt) = " 40"
-                lastElement(12, hndCnt) = makeUniform(redius)
+                lastElement(12, hndCnt) = makeUniform(radius)
                 lastElement(13, hndCnt) = " 50"
                 lastElement(14, hndCnt) = makeUniform(firstAngle)
                 lastElement(15, hndCnt) = " 51"

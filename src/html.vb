@@ -3,7 +3,7 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Module html
 	''' <summary>
-	''' The page being built is held in this one buffer: writeHeder replaces its content, the cell
+	''' The page being built is held in this one buffer: writeHeader replaces its content, the cell
 	''' writers append to it, and writeEnd writes it to the file. Only one page can be built at a
 	''' time.
 	''' </summary>
@@ -63,9 +63,9 @@ Module html
                 If cellCnt = 0 And fileExpress(intCnt).fg = True Then
                     pageNo = pageNo + 1
                     If makeFlg = True Then
-                        addHtlmfile(folderPath & outFolderName & "\datum.dat", intHtmlName)
+                        addHtmlFile(folderPath & outFolderName & "\datum.dat", intHtmlName)
                     End If
-                    writeHeder(intHtmlName, fileSpec & numberTrim(CShort(pageNo), nameDigits))
+                    writeHeader(intHtmlName, fileSpec & numberTrim(CShort(pageNo), nameDigits))
                     rowEnd = False
                 ElseIf ((cellCnt + 1) Mod (rowCount * colCount)) = 0 And fileExpress(intCnt).fg = True Then
                     ' With one column every cell after a page's first starts its own row.
@@ -90,9 +90,9 @@ Module html
                     pageNo = pageNo + 1
                     intHtmlName = folderPath & fileSpec & numberTrim(CShort(pageNo), nameDigits) & ".html"
                     If makeFlg = True Then
-                        addHtlmfile(folderPath & outFolderName & "\datum.dat", intHtmlName)
+                        addHtmlFile(folderPath & outFolderName & "\datum.dat", intHtmlName)
                     End If
-                    writeHeder(intHtmlName, fileSpec & numberTrim(CShort(pageNo), nameDigits))
+                    writeHeader(intHtmlName, fileSpec & numberTrim(CShort(pageNo), nameDigits))
                     rowEnd = False
                 ElseIf (cellCnt + 1) Mod colCount = 0 And fileExpress(intCnt).fg = True Then
                     ' With one column only the row break is written here. The cell itself is added
@@ -168,7 +168,7 @@ Module html
 		''' Appends one page path to the index file in Shift_JIS (code page 932). Each entry is
 		''' preceded by a line break, so a new index file begins with an empty line.
 		''' </summary>
-		Private Sub addHtlmfile(ByVal dbfileName As String, ByVal fileName As String)
+		Private Sub addHtmlFile(ByVal dbfileName As String, ByVal fileName As String)
 			'目次用のhtmlファイルへの書き込み
 			'''''File操作（ADD）
             IO.File.AppendAllText(dbfileName, vbCrLf & fileName, System.Text.Encoding.GetEncoding(932))
@@ -178,7 +178,7 @@ Module html
 		''' Starts a new page, replacing anything left in the buffer, and leaves the first table row
 		''' open. Only writeEnd writes to fileName.
 		''' </summary>
-		Private Sub writeHeder(ByVal fileName As String, ByVal titleStr As String)
+		Private Sub writeHeader(ByVal fileName As String, ByVal titleStr As String)
 			Dim al As String ' "
 			al = """"
 			writeStr = "<!DOCTYPE HTML PUBLIC " & al & "-//W3C//DTD HTML 4.01 Transitional//EN" & al & ">" & vbCrLf

@@ -19,16 +19,16 @@ Module mainRead
         ''' <summary>
         ''' Counts lines in the system default ANSI encoding.
         ''' </summary>
-        Public Function getFileLines(ByVal tergrtName As String) As Integer
+        Public Function getFileLines(ByVal targetName As String) As Integer
             Dim Lines As Integer
             Dim aLine As String
-            Dim fileStreamRed As New System.IO.StreamReader(tergrtName, System.Text.Encoding.Default)
-            While fileStreamRed.Peek() <> -1
-                aLine = fileStreamRed.ReadLine()
+            Dim fileStreamReader As New System.IO.StreamReader(targetName, System.Text.Encoding.Default)
+            While fileStreamReader.Peek() <> -1
+                aLine = fileStreamReader.ReadLine()
                 System.Diagnostics.Debug.WriteLine(aLine)
                 Lines = Lines + 1
             End While
-            fileStreamRed.Close()
+            fileStreamReader.Close()
             getFileLines = Lines
         End Function
         Public Function readDxf_new(ByVal myfileName As String) As readData
@@ -98,7 +98,7 @@ Module mainRead
 
             System.Diagnostics.Debug.WriteLine("ファイルの最後まで読み終えました")
 
-            calcRaito()
+            calcRatio()
             'プロパティバー用
 
             Dim elemData As New ArrayList
@@ -123,7 +123,7 @@ Module mainRead
                 End If
             Next
 
-            elemSoat(elemData)
+            elemSort(elemData)
 
             'read PointsData
             If Not (pointDia Is Nothing) Then
@@ -195,7 +195,7 @@ Module mainRead
         ''' equal sizes together. Equal sizes with other colours between them still give more than
         ''' one group.
         ''' </summary>
-        Private Sub elemSoat(ByVal al As ArrayList)
+        Private Sub elemSort(ByVal al As ArrayList)
             Dim MyComparer As New MyComparer
             Dim eData As clsArrangement
             MyComparer.Key = MyComparer.SortKey.elmLenght
@@ -314,7 +314,7 @@ Module mainRead
             Loop
             System.Diagnostics.Debug.WriteLine("ファイルの最後まで読み終えました")
             FileClose(fileNo)
-            calcRaito()
+            calcRatio()
         End Sub
 
         ''' <summary>
@@ -322,7 +322,7 @@ Module mainRead
         ''' scale from the tighter side. Example: a 410 by 210 area and a 100 by 100 drawing give ir
         ''' = 0.5, below ratio 1. So re = 200 / 100 = 2 and mx = (410 − 200) / 2 = 105.
         ''' </summary>
-        Public Function calcRaito() As Single
+        Public Function calcRatio() As Single
 
             Dim ratio, ir, iv As Single
             Dim rLimAera As limAeraElm

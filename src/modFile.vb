@@ -2,7 +2,7 @@ Imports Scripting
 
 Module modFile
     ''' <summary>
-    ''' fileSoter swaps entries of this structure field by field, so every field here has to appear
+    ''' fileSorter swaps entries of this structure field by field, so every field here has to appear
     ''' in each of its swap blocks.
     ''' </summary>
     Public Structure fileElms
@@ -34,13 +34,13 @@ Module modFile
         ''' CreateDirectory also makes missing parent folders, and it succeeds when the folder
         ''' already exists. On failure the message is shown and False is returned.
         ''' </summary>
-        Public Function makeFolder(ByVal folderNama As String) As Boolean
+        Public Function makeFolder(ByVal folderName As String) As Boolean
 
             Dim bRet As Boolean = True
 
             Try
                 '---フォルダ'
-                System.IO.Directory.CreateDirectory(folderNama)
+                System.IO.Directory.CreateDirectory(folderName)
 
             Catch ex As Exception
                 bRet = False
@@ -66,21 +66,21 @@ Module modFile
         ''' then deletes the folder with everything in it. An exception from that second delete is
         ''' not caught here.
         ''' </summary>
-        Public Sub delFolder(ByVal folderNmae As String)
+        Public Sub delFolder(ByVal folderName As String)
 
             Try
-                System.IO.Directory.Delete(folderNmae)
+                System.IO.Directory.Delete(folderName)
                 System.Windows.Forms.MessageBox.Show("空フォルダを削除しました")
 
             Catch ex As Exception
                 System.Windows.Forms.MessageBox.Show(ex.Message)
-                System.IO.Directory.Delete(folderNmae, True)
+                System.IO.Directory.Delete(folderName, True)
                 System.Windows.Forms.MessageBox.Show("フォルダ及びフォルダ内を全て削除しました")
             End Try
 
         End Sub
 
-        Public Sub copyFolder(ByVal fromfolderNmae As String, ByVal tofolderNmae As String)
+        Public Sub copyFolder(ByVal fromFolderName As String, ByVal toFolderName As String)
 
 
             Dim fileSystem As New FileSystemObject
@@ -88,9 +88,9 @@ Module modFile
             ' The destination is created first because the path passed to CopyFolder ends in "\",
             ' which makes FileSystemObject copy the source into that existing folder. The True
             ' argument overwrites files already there.
-            System.IO.Directory.CreateDirectory(tofolderNmae + "\")
+            System.IO.Directory.CreateDirectory(toFolderName + "\")
 
-            fileSystem.CopyFolder(fromfolderNmae, tofolderNmae + "\", True)
+            fileSystem.CopyFolder(fromFolderName, toFolderName + "\", True)
 
 
         End Sub
@@ -319,7 +319,7 @@ Module modFile
         ''' puts the smaller value first. Equal keys are never swapped, so their order is kept. With
         ''' fileCnt of 0 or 1 nothing runs.
         ''' </summary>
-        Public Sub fileSoter(ByVal sortMethod As Boolean, ByVal updownMethod As Boolean)
+        Public Sub fileSorter(ByVal sortMethod As Boolean, ByVal updownMethod As Boolean)
 
             Dim tmpfileexp As fileElms
             Dim ins_point As Short
