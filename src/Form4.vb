@@ -23,7 +23,7 @@ Public Class Form4
     Private Sub readFolder()
         Dim cFiler As New modFile.clsFiler
         Dim cComp As New commonCalc.clsCommonCalc
-        Dim rLimAera As limAeraElm
+        Dim rLimArea As limAreaElm
         Dim files() As String = System.IO.Directory.GetFiles(folderIndex, "*.dxf")
         Dim i As Integer
 
@@ -37,9 +37,9 @@ Public Class Form4
                 .wt = cFiler.gettimeStamp(files(i), 1)
                 .rs = cFiler.numberReplace(.fn)
                 .al = (New mainRead.clsMainRead).readDxf_new(files(i)).ll
-                rLimAera = cComp.ruberCalc(0, ec - 1)
-                .xs = rLimAera.rw
-                .ys = rLimAera.rh
+                rLimArea = cComp.ruberCalc(0, ec - 1)
+                .xs = rLimArea.rw
+                .ys = rLimArea.rh
                 .fg = True
             End With
         Next

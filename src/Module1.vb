@@ -40,7 +40,7 @@ Module Module1
     ''' <summary>
     ''' The overall box: ax and ay the largest, ix and iy the smallest, rw and rh its size.
     ''' </summary>
-    Public Structure limAeraElm
+    Public Structure limAreaElm
         Dim ax, ay, ix, iy, rw, rh As Double
     End Structure
 

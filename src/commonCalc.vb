@@ -21,11 +21,11 @@ Module commonCalc
         ''' を検索し最大・最小の番地を求める
         ''' 四角の左上右下の座標を求める
         ''' </remarks>
-        Public Function ruberCalc(ByVal stNum As Integer, ByVal enNum As Integer) As limAeraElm
+        Public Function ruberCalc(ByVal stNum As Integer, ByVal enNum As Integer) As limAreaElm
             ' The box covers dxfElem(stNum) to dxfElem(enNum): its top is the largest tx/ty and
             ' its bottom the smallest bx/by. If enNum is below stNum, only stNum's values are
             ' used. For example, tx values 5 and 8 with bx values 1 and 2 give rw = 7.
-            Dim ruberRet As limAeraElm
+            Dim ruberRet As limAreaElm
             Dim L%
             L = stNum
             ruberRet.ax = dxfElem(stNum).tx

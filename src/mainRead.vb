@@ -325,30 +325,30 @@ Module mainRead
         Public Function calcRatio() As Single
 
             Dim ratio, ir, iv As Single
-            Dim rLimAera As limAeraElm
+            Dim rLimArea As limAreaElm
             Dim cComp As commonCalc.clsCommonCalc
             '外形寸法算出
             If ec = 0 Then Exit Function
             cComp = New commonCalc.clsCommonCalc
-            rLimAera = cComp.ruberCalc(0, ec - 1)
+            rLimArea = cComp.ruberCalc(0, ec - 1)
             ' A box of zero width leaves the scale unchanged. A zero height gives ratio 0, which
             ' always takes the width branch.
-            If Not rLimAera.rw = 0 Then
-                ratio = rLimAera.rh / rLimAera.rw
+            If Not rLimArea.rw = 0 Then
+                ratio = rLimArea.rh / rLimArea.rw
                 ir = (picData.hi - 10) / (picData.wi - 10)
                 iv = ir
                 If iv < ratio Then
-                    picData.re = (picData.hi - 10) / rLimAera.rh
+                    picData.re = (picData.hi - 10) / rLimArea.rh
                     ''1.2.0Y Modify 
                     picData.my = -4
-                    picData.mx = (picData.wi - (rLimAera.rw * picData.re)) / 2
+                    picData.mx = (picData.wi - (rLimArea.rw * picData.re)) / 2
                 Else
-                    picData.re = (picData.wi - 10) / rLimAera.rw
+                    picData.re = (picData.wi - 10) / rLimArea.rw
                     '1.2.0X Modify
                     picData.mx = 4
                     ' The vertical offset is stored negated, like the fixed −4 in the other
                     ' branch.
-                    picData.my = (picData.hi - (rLimAera.rh * picData.re)) / 2 * -1
+                    picData.my = (picData.hi - (rLimArea.rh * picData.re)) / 2 * -1
                 End If
             End If
             '1.1.0, No need if return retio.
@@ -361,47 +361,47 @@ Module mainRead
         ''' </summary>
         Public Sub zeroModi()
             Dim ub As Long
-            Dim rLimAera As limAeraElm
+            Dim rLimArea As limAreaElm
             Dim cComp As New commonCalc.clsCommonCalc
 
-            rLimAera = cComp.ruberCalc(0, ec - 1)
+            rLimArea = cComp.ruberCalc(0, ec - 1)
             For ub = 0 To ec - 1
                 ' Matches fi exactly, not its last digit, so an entry with any other fi leaves
                 ' grElm(ub) as it was.
                 Select Case dxfElem(ub).fi
                     '1.2.0, Point
                     Case 0
-                        grElm(ub).rx = dxfElem(ub).rx - rLimAera.ix
-                        grElm(ub).ry = dxfElem(ub).ry - rLimAera.iy
+                        grElm(ub).rx = dxfElem(ub).rx - rLimArea.ix
+                        grElm(ub).ry = dxfElem(ub).ry - rLimArea.iy
                         grElm(ub).rw = dxfElem(ub).rw
                         grElm(ub).rh = dxfElem(ub).rh
-                        grElm(ub).cx = dxfElem(ub).cx - rLimAera.ix
-                        grElm(ub).cy = dxfElem(ub).cy - rLimAera.iy
+                        grElm(ub).cx = dxfElem(ub).cx - rLimArea.ix
+                        grElm(ub).cy = dxfElem(ub).cy - rLimArea.iy
                         '1.2.0, Line
                     Case 1
-                        grElm(ub).sx = dxfElem(ub).sx - rLimAera.ix
-                        grElm(ub).sy = dxfElem(ub).sy - rLimAera.iy
-                        grElm(ub).ex = dxfElem(ub).ex - rLimAera.ix
-                        grElm(ub).ey = dxfElem(ub).ey - rLimAera.iy
+                        grElm(ub).sx = dxfElem(ub).sx - rLimArea.ix
+                        grElm(ub).sy = dxfElem(ub).sy - rLimArea.iy
+                        grElm(ub).ex = dxfElem(ub).ex - rLimArea.ix
+                        grElm(ub).ey = dxfElem(ub).ey - rLimArea.iy
                     ' Arcs need their end points and also the full-circle box used for resizing.
                     Case 2
-                        grElm(ub).sx = dxfElem(ub).sx - rLimAera.ix
-                        grElm(ub).sy = dxfElem(ub).sy - rLimAera.iy
-                        grElm(ub).ex = dxfElem(ub).ex - rLimAera.ix
-                        grElm(ub).ey = dxfElem(ub).ey - rLimAera.iy
-                        grElm(ub).rx = dxfElem(ub).rx - rLimAera.ix
-                        grElm(ub).ry = dxfElem(ub).ry - rLimAera.iy
+                        grElm(ub).sx = dxfElem(ub).sx - rLimArea.ix
+                        grElm(ub).sy = dxfElem(ub).sy - rLimArea.iy
+                        grElm(ub).ex = dxfElem(ub).ex - rLimArea.ix
+                        grElm(ub).ey = dxfElem(ub).ey - rLimArea.iy
+                        grElm(ub).rx = dxfElem(ub).rx - rLimArea.ix
+                        grElm(ub).ry = dxfElem(ub).ry - rLimArea.iy
                         grElm(ub).rw = dxfElem(ub).rw
                         grElm(ub).rh = dxfElem(ub).rh
-                        grElm(ub).cx = dxfElem(ub).cx - rLimAera.ix
-                        grElm(ub).cy = dxfElem(ub).cy - rLimAera.iy
+                        grElm(ub).cx = dxfElem(ub).cx - rLimArea.ix
+                        grElm(ub).cy = dxfElem(ub).cy - rLimArea.iy
                     Case 3
-                        grElm(ub).rx = dxfElem(ub).rx - rLimAera.ix
-                        grElm(ub).ry = dxfElem(ub).ry - rLimAera.iy
+                        grElm(ub).rx = dxfElem(ub).rx - rLimArea.ix
+                        grElm(ub).ry = dxfElem(ub).ry - rLimArea.iy
                         grElm(ub).rw = dxfElem(ub).rw
                         grElm(ub).rh = dxfElem(ub).rh
-                        grElm(ub).cx = dxfElem(ub).cx - rLimAera.ix
-                        grElm(ub).cy = dxfElem(ub).cy - rLimAera.iy
+                        grElm(ub).cx = dxfElem(ub).cx - rLimArea.ix
+                        grElm(ub).cy = dxfElem(ub).cy - rLimArea.iy
                 End Select
             Next
         End Sub
@@ -413,7 +413,7 @@ Module mainRead
         Public Function readPoint_new(ByVal filecol As Integer) As Integer
             Dim cnt As Integer
             Dim readline As String
-            Dim rLimAera As rectPoint
+            Dim rLimArea As rectPoint
             Dim cComp As New commonCalc.clsCommonCalc
             cnt = filecol + 1
             Do
@@ -466,15 +466,15 @@ Module mainRead
             ' With ra = 1 each point carries a length of about 6.283, and that length counts
             ' toward the total length.
             dxfElem(ec).le = dxfElem(ec).ra * 2 * pi
-            rLimAera = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
-            dxfElem(ec).bx = rLimAera.bx
-            dxfElem(ec).by = rLimAera.by
-            dxfElem(ec).tx = rLimAera.tx
-            dxfElem(ec).ty = rLimAera.ty
+            rLimArea = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
+            dxfElem(ec).bx = rLimArea.bx
+            dxfElem(ec).by = rLimArea.by
+            dxfElem(ec).tx = rLimArea.tx
+            dxfElem(ec).ty = rLimArea.ty
             'for resize
-            dxfElem(ec).rx = rLimAera.bx
+            dxfElem(ec).rx = rLimArea.bx
             ' The resize box is anchored at bx and ty and is 2·ra wide and high.
-            dxfElem(ec).ry = rLimAera.ty
+            dxfElem(ec).ry = rLimArea.ty
             dxfElem(ec).rw = dxfElem(ec).ra * 2
             dxfElem(ec).rh = dxfElem(ec).ra * 2
             ec = ec + 1
@@ -491,7 +491,7 @@ Module mainRead
         Private Function ReadLine_new(ByVal filecol As Integer) As Integer
             Dim cnt As Integer
             Dim readline As String
-            Dim rLimAera As rectPoint
+            Dim rLimArea As rectPoint
             Dim cComp As commonCalc.clsCommonCalc
             cnt = filecol + 1
             Do
@@ -538,11 +538,11 @@ Module mainRead
             cComp = New commonCalc.clsCommonCalc
             dxfElem(ec).le = cComp.LenghtL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
             dxfElem(ec).an = cComp.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).sx)
-            rLimAera = cComp.rectangSearchL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
-            dxfElem(ec).bx = rLimAera.bx
-            dxfElem(ec).by = rLimAera.by
-            dxfElem(ec).tx = rLimAera.tx
-            dxfElem(ec).ty = rLimAera.ty
+            rLimArea = cComp.rectangSearchL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
+            dxfElem(ec).bx = rLimArea.bx
+            dxfElem(ec).by = rLimArea.by
+            dxfElem(ec).tx = rLimArea.tx
+            dxfElem(ec).ty = rLimArea.ty
 
             ec = ec + 1
             If (ec Mod 100) = 0 Then ReDim Preserve dxfElem(ec + 100)
@@ -557,7 +557,7 @@ Module mainRead
             Dim cnt As Integer
             Dim readline As String
             Dim cComp As New commonCalc.clsCommonCalc
-            Dim rLimAera As rectPoint
+            Dim rLimArea As rectPoint
             cnt = filecol + 1
             Do
                 readline = dxfLines(cnt)
@@ -646,16 +646,16 @@ Module mainRead
             dxfElem(ec).ex = zahyouX(dxfElem(ec).ea, dxfElem(ec).ra, dxfElem(ec).cx)
             dxfElem(ec).ey = zahyouY(dxfElem(ec).ea, dxfElem(ec).ra, dxfElem(ec).cy)
             dxfElem(ec).le = cComp.LenghtARC(dxfElem(ec).sa, dxfElem(ec).ea, dxfElem(ec).ra)
-            rLimAera = cComp.rectangSearchA(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra, dxfElem(ec).sa, dxfElem(ec).ea)
-            dxfElem(ec).bx = rLimAera.bx
-            dxfElem(ec).by = rLimAera.by
-            dxfElem(ec).tx = rLimAera.tx
-            dxfElem(ec).ty = rLimAera.ty
+            rLimArea = cComp.rectangSearchA(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra, dxfElem(ec).sa, dxfElem(ec).ea)
+            dxfElem(ec).bx = rLimArea.bx
+            dxfElem(ec).by = rLimArea.by
+            dxfElem(ec).tx = rLimArea.tx
+            dxfElem(ec).ty = rLimArea.ty
             ' The resize box uses the full circle, not just the arc's extent.
-            rLimAera = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
+            rLimArea = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
             'resize用
-            dxfElem(ec).rx = rLimAera.bx
-            dxfElem(ec).ry = rLimAera.ty
+            dxfElem(ec).rx = rLimArea.bx
+            dxfElem(ec).ry = rLimArea.ty
             dxfElem(ec).rw = dxfElem(ec).ra * 2
             dxfElem(ec).rh = dxfElem(ec).ra * 2
             ec = ec + 1
@@ -668,7 +668,7 @@ Module mainRead
 
             Dim cnt As Integer
             Dim readline As String
-            Dim rLimAera As rectPoint
+            Dim rLimArea As rectPoint
             Dim cComp As New commonCalc.clsCommonCalc
             cnt = filecol + 1
             Do
@@ -713,14 +713,14 @@ Module mainRead
             dxfElem(ec).ey = dxfElem(ec).cy + dxfElem(ec).ra
             ' This is the circumference, e.g. ra = 5 gives about 31.416.
             dxfElem(ec).le = dxfElem(ec).ra * 2 * pi
-            rLimAera = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
-            dxfElem(ec).bx = rLimAera.bx
-            dxfElem(ec).by = rLimAera.by
-            dxfElem(ec).tx = rLimAera.tx
-            dxfElem(ec).ty = rLimAera.ty
+            rLimArea = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
+            dxfElem(ec).bx = rLimArea.bx
+            dxfElem(ec).by = rLimArea.by
+            dxfElem(ec).tx = rLimArea.tx
+            dxfElem(ec).ty = rLimArea.ty
             'for resize
-            dxfElem(ec).rx = rLimAera.bx
-            dxfElem(ec).ry = rLimAera.ty
+            dxfElem(ec).rx = rLimArea.bx
+            dxfElem(ec).ry = rLimArea.ty
             dxfElem(ec).rw = dxfElem(ec).ra * 2
             dxfElem(ec).rh = dxfElem(ec).ra * 2
             ec = ec + 1
@@ -730,7 +730,7 @@ Module mainRead
 
         Public Sub readPoint(ByVal fileNo As Integer)
             Dim readline As String
-            Dim rLimAera As rectPoint
+            Dim rLimArea As rectPoint
             Dim cComp As New commonCalc.clsCommonCalc
             Do
                 readline = LineInput(fileNo)
@@ -767,14 +767,14 @@ Module mainRead
             dxfElem(ec).ex = dxfElem(ec).cx + dxfElem(ec).ra
             dxfElem(ec).ey = dxfElem(ec).cy + dxfElem(ec).ra
             dxfElem(ec).le = dxfElem(ec).ra * 2 * pi
-            rLimAera = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
-            dxfElem(ec).bx = rLimAera.bx
-            dxfElem(ec).by = rLimAera.by
-            dxfElem(ec).tx = rLimAera.tx
-            dxfElem(ec).ty = rLimAera.ty
+            rLimArea = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
+            dxfElem(ec).bx = rLimArea.bx
+            dxfElem(ec).by = rLimArea.by
+            dxfElem(ec).tx = rLimArea.tx
+            dxfElem(ec).ty = rLimArea.ty
             'for resize
-            dxfElem(ec).rx = rLimAera.bx
-            dxfElem(ec).ry = rLimAera.ty
+            dxfElem(ec).rx = rLimArea.bx
+            dxfElem(ec).ry = rLimArea.ty
             dxfElem(ec).rw = dxfElem(ec).ra * 2
             dxfElem(ec).rh = dxfElem(ec).ra * 2
             ec = ec + 1
@@ -784,7 +784,7 @@ Module mainRead
 
         Private Sub ReadLine(ByVal fileNo As Integer)
             Dim readline As String
-            Dim rLimAera As rectPoint
+            Dim rLimArea As rectPoint
             Dim cComp As commonCalc.clsCommonCalc
             Do
                 readline = LineInput(fileNo)
@@ -821,11 +821,11 @@ Module mainRead
             cComp = New commonCalc.clsCommonCalc
             dxfElem(ec).le = cComp.LenghtL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
             dxfElem(ec).an = cComp.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).sx)
-            rLimAera = cComp.rectangSearchL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
-            dxfElem(ec).bx = rLimAera.bx
-            dxfElem(ec).by = rLimAera.by
-            dxfElem(ec).tx = rLimAera.tx
-            dxfElem(ec).ty = rLimAera.ty
+            rLimArea = cComp.rectangSearchL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
+            dxfElem(ec).bx = rLimArea.bx
+            dxfElem(ec).by = rLimArea.by
+            dxfElem(ec).tx = rLimArea.tx
+            dxfElem(ec).ty = rLimArea.ty
 
             ec = ec + 1
             If (ec Mod 100) = 0 Then ReDim Preserve dxfElem(ec + 100)
@@ -833,7 +833,7 @@ Module mainRead
 
         Private Sub ReadARC(ByVal fileNo As Integer)
             Dim readline As String
-            Dim rLimAera As rectPoint
+            Dim rLimArea As rectPoint
             Dim cComp As New commonCalc.clsCommonCalc
             Do
                 readline = LineInput(fileNo)
@@ -907,15 +907,15 @@ Module mainRead
             dxfElem(ec).ex = zahyouX(dxfElem(ec).ea, dxfElem(ec).ra, dxfElem(ec).cx)
             dxfElem(ec).ey = zahyouY(dxfElem(ec).ea, dxfElem(ec).ra, dxfElem(ec).cy)
             dxfElem(ec).le = cComp.LenghtARC(dxfElem(ec).sa, dxfElem(ec).ea, dxfElem(ec).ra)
-            rLimAera = cComp.rectangSearchA(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra, dxfElem(ec).sa, dxfElem(ec).ea)
-            dxfElem(ec).bx = rLimAera.bx
-            dxfElem(ec).by = rLimAera.by
-            dxfElem(ec).tx = rLimAera.tx
-            dxfElem(ec).ty = rLimAera.ty
-            rLimAera = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
+            rLimArea = cComp.rectangSearchA(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra, dxfElem(ec).sa, dxfElem(ec).ea)
+            dxfElem(ec).bx = rLimArea.bx
+            dxfElem(ec).by = rLimArea.by
+            dxfElem(ec).tx = rLimArea.tx
+            dxfElem(ec).ty = rLimArea.ty
+            rLimArea = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
             'resize用
-            dxfElem(ec).rx = rLimAera.bx
-            dxfElem(ec).ry = rLimAera.ty
+            dxfElem(ec).rx = rLimArea.bx
+            dxfElem(ec).ry = rLimArea.ty
             dxfElem(ec).rw = dxfElem(ec).ra * 2
             dxfElem(ec).rh = dxfElem(ec).ra * 2
             ec = ec + 1
@@ -924,7 +924,7 @@ Module mainRead
 
         Private Sub ReadCircle(ByVal fileNo As Integer)
             Dim readline As String
-            Dim rLimAera As rectPoint
+            Dim rLimArea As rectPoint
             Dim cComp As New commonCalc.clsCommonCalc
             Do
                 readline = LineInput(fileNo)
@@ -959,14 +959,14 @@ Module mainRead
             dxfElem(ec).ex = dxfElem(ec).cx + dxfElem(ec).ra
             dxfElem(ec).ey = dxfElem(ec).cy + dxfElem(ec).ra
             dxfElem(ec).le = dxfElem(ec).ra * 2 * pi
-            rLimAera = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
-            dxfElem(ec).bx = rLimAera.bx
-            dxfElem(ec).by = rLimAera.by
-            dxfElem(ec).tx = rLimAera.tx
-            dxfElem(ec).ty = rLimAera.ty
+            rLimArea = cComp.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
+            dxfElem(ec).bx = rLimArea.bx
+            dxfElem(ec).by = rLimArea.by
+            dxfElem(ec).tx = rLimArea.tx
+            dxfElem(ec).ty = rLimArea.ty
             'for resize
-            dxfElem(ec).rx = rLimAera.bx
-            dxfElem(ec).ry = rLimAera.ty
+            dxfElem(ec).rx = rLimArea.bx
+            dxfElem(ec).ry = rLimArea.ty
             dxfElem(ec).rw = dxfElem(ec).ra * 2
             dxfElem(ec).rh = dxfElem(ec).ra * 2
             ec = ec + 1

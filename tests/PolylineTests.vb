@@ -80,7 +80,7 @@ Public Class PolylineTests
         Assert.Equal(20, dxfElem(0).cy, 6)
         Assert.Equal(50, dxfElem(0).ra, 6)
         Assert.Equal(100 * Math.PI, dxfElem(0).le, 4)
-        Dim box As limAeraElm = (New commonCalc.clsCommonCalc).ruberCalc(0, ec - 1)
+        Dim box As limAreaElm = (New commonCalc.clsCommonCalc).ruberCalc(0, ec - 1)
         Assert.Equal({100.0, 100.0}, {box.rw, box.rh})
     End Sub
 
@@ -90,7 +90,7 @@ Public Class PolylineTests
         Dim result As readData = read(False, polyline({0, 0, 20, 0, 20, 30, 0, 30}, " 42 1").Concat({"LINE 8 0 10 0 20 0 11 0 21 30"}).ToArray())
         Assert.Equal(4, ec)
         Assert.Equal({10.0, 0.0, 10.0}, {dxfElem(0).cx, dxfElem(0).cy, dxfElem(0).ra})
-        Dim box As limAeraElm = (New commonCalc.clsCommonCalc).ruberCalc(0, ec - 1)
+        Dim box As limAreaElm = (New commonCalc.clsCommonCalc).ruberCalc(0, ec - 1)
         Assert.Equal({20.0, 40.0}, {box.rw, box.rh})
         Assert.Equal(CSng(10 * Math.PI + 80), result.ll, 3)
         ' The second polyline starts where the first one ended.

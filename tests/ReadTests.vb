@@ -61,7 +61,7 @@ Public Class ReadTests
         ' 100 by 100 is taller than the area's shape, so the height decides the scale.
         Call (New mainRead.clsMainRead).readDxf_new(writeDxf(folder, "tall.dxf",
             "LINE 8 0 10 20 20 30 11 120 21 30", "CIRCLE 8 0 10 70 20 80 40 50"))
-        Dim box As limAeraElm = cComp.ruberCalc(0, ec - 1)
+        Dim box As limAreaElm = cComp.ruberCalc(0, ec - 1)
         Assert.Equal({20.0, 30.0, 120.0, 130.0, 100.0, 100.0}, {box.ix, box.iy, box.ax, box.ay, box.rw, box.rh})
         Assert.Equal({2.0F, 105.0F, -4.0F}, {picData.re, picData.mx, picData.my})
         ' 300 by 100 is wider, so the width decides it.
