@@ -255,7 +255,7 @@ Module DxfConv
             End If
 
             Dim clsCommon As New commonCalc.clsCommonCalc
-            getArc.le = clsCommon.LenghtL(stpointX, stpointY, enpointX, enpointY)
+            getArc.le = clsCommon.LengthL(stpointX, stpointY, enpointX, enpointY)
             getArc.an = clsCommon.Khantei(Math.Abs(stpointY - enpointY), Math.Abs(stpointX - enpointX))
         End Function
 

@@ -332,7 +332,7 @@ Module Graphic
                         End If
                     Case 2
                         su = c.calcAng(regrElm(k).cx, regrElm(k).cy, X, Y)
-                        cra = c.LenghtL(regrElm(k).cx, regrElm(k).cy, X, Y)
+                        cra = c.LengthL(regrElm(k).cx, regrElm(k).cy, X, Y)
                         ' The click counts only when its distance from the centre is within
                         ' cursorHani of the screen radius, which makes the hit area a ring.
                         If cra > regrElm(k).ra - cursorHani And cra < regrElm(k).ra + cursorHani Then
@@ -373,7 +373,7 @@ Module Graphic
                             End If
                         End If
                     Case 3
-                        cra = c.LenghtL(regrElm(k).cx, regrElm(k).cy, X, Y)
+                        cra = c.LengthL(regrElm(k).cx, regrElm(k).cy, X, Y)
                         If cra > regrElm(k).ra - cursorHani And cra < regrElm(k).ra + cursorHani Then
                             elmSearch = True
                             If Not dxfElem(k).sc Then

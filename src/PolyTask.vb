@@ -409,13 +409,13 @@ Module PolyTask
                     newElement(cnt).sy = polyElement(ccnt).Y
                     newElement(cnt).ex = polyElement(ccnt + 1).X
                     newElement(cnt).ey = polyElement(ccnt + 1).Y
-                    newElement(cnt).lo = CC.LenghtL(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
+                    newElement(cnt).lo = CC.LengthL(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
                     newElement(cnt).bu = 0
                     ' The first segment has no previous vertex, so its front share starts at 0.
                     newElement(cnt).fbu = 0
 
                     oneVirtual = [conSt].cir_3Point(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
-                    vera2 = CC.LenghtL(polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
+                    vera2 = CC.LengthL(polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
                     ' The circle's bulge is shared in proportion to segment length. A bulge of
                     ' 0.2, with this segment 3 long and the next 1 long, gives 0.2*3/4 = 0.15.
                     newElement(cnt).bbu = oneVirtual.bu * newElement(cnt).lo / (newElement(cnt).lo + vera2)
@@ -426,7 +426,7 @@ Module PolyTask
                     newElement(cnt).sy = polyElement(ccnt).Y
                     newElement(cnt).ex = polyElement(ccnt + 1).X
                     newElement(cnt).ey = polyElement(ccnt + 1).Y
-                    newElement(cnt).lo = CC.LenghtL(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
+                    newElement(cnt).lo = CC.LengthL(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
                     newElement(cnt).bu = 0
 
                     oneVirtual = [conSt].cir_3Point(polyElement(ccnt - 1).X, polyElement(ccnt - 1).Y, polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
@@ -441,14 +441,14 @@ Module PolyTask
                     newElement(cnt).sy = polyElement(ccnt).Y
                     newElement(cnt).ex = polyElement(ccnt + 1).X
                     newElement(cnt).ey = polyElement(ccnt + 1).Y
-                    newElement(cnt).lo = CC.LenghtL(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
+                    newElement(cnt).lo = CC.LengthL(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
                     newElement(cnt).bu = 0
 
                     oneVirtual = [conSt].cir_3Point(polyElement(ccnt - 1).X, polyElement(ccnt - 1).Y, polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
                     newElement(cnt).fbu = oneVirtual.bu * newElement(cnt).lo / (newElement(cnt).lo + newElement(cnt - 1).lo)
 
                     twoVirtual = [conSt].cir_3Point(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
-                    vera2 = CC.LenghtL(polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
+                    vera2 = CC.LengthL(polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
                     newElement(cnt).bbu = twoVirtual.bu * newElement(cnt).lo / (newElement(cnt).lo + vera2)
                     newElement(cnt).an = twoVirtual.va
 
@@ -469,10 +469,10 @@ Module PolyTask
                 newElement(cnt).sy = polyElement(vercnt - 1).Y
                 newElement(cnt).ex = polyElement(0).X
                 newElement(cnt).ey = polyElement(0).Y
-                newElement(cnt).lo = CC.LenghtL(polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y, polyElement(0).X, polyElement(0).Y)
+                newElement(cnt).lo = CC.LengthL(polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y, polyElement(0).X, polyElement(0).Y)
                 newElement(cnt).bu = 0
                 oneVirtual = [conSt].cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y, polyElement(0).X, polyElement(0).Y)
-                vera2 = CC.LenghtL(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y)
+                vera2 = CC.LengthL(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y)
                 newElement(cnt).fbu = oneVirtual.bu * newElement(cnt).lo / (newElement(cnt).lo + newElement(cnt - 1).lo)
                 ' The closing segment and the old last segment share the circle through the last
                 ' two vertices and the first, so the old last segment's back share is filled here.
@@ -492,13 +492,13 @@ Module PolyTask
                 ' seam.
                 oneVirtual = [conSt].cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(0).fbu = oneVirtual.bu * newElement(0).lo / (newElement(0).lo + newElement(cnt - 1).lo)
-                vera1 = CC.LenghtL(polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
+                vera1 = CC.LengthL(polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(cnt - 1).bbu = oneVirtual.bu * newElement(cnt - 1).lo / (newElement(cnt - 1).lo + newElement(0).lo)
             ElseIf Not polyInfo.cl And polyElement(0).X = polyElement(vercnt - 1).X And _
             Not polyInfo.cl And polyElement(0).Y = polyElement(vercnt - 1).Y Then
                 oneVirtual = [conSt].cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(0).fbu = oneVirtual.bu * newElement(0).lo / (newElement(0).lo + newElement(cnt - 1).lo)
-                vera1 = CC.LenghtL(polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
+                vera1 = CC.LengthL(polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(cnt - 1).bbu = oneVirtual.bu * newElement(cnt - 1).lo / (newElement(cnt - 1).lo + newElement(0).lo)
             Else
                 ' Open ends have only one share. Doubling it means the averaging below leaves the
@@ -594,7 +594,7 @@ Module PolyTask
                 End If
                 For ccnt = sbCcnt + 1 To cnt - 1
                     If transElement(stock1).fi = 2 Then
-                        subc = Cal.LenghtL(transElement(stock1).cx, transElement(stock1).cy, transElement(ccnt).cx, transElement(ccnt).cy)
+                        subc = Cal.LengthL(transElement(stock1).cx, transElement(stock1).cy, transElement(ccnt).cx, transElement(ccnt).cy)
                         If transElement(ccnt).ra < transElement(stock1).ra * (1 + indefiner) And _
                         transElement(ccnt).ra > transElement(stock1).ra * (1 - indefiner) And _
                         subc < transElement(stock1).ra * ref_length Then
@@ -680,7 +680,7 @@ Module PolyTask
                     ' Only arcs start a run. A line is copied, and the walk moves to the next
                     ' element.
                     If transElement(koukan).fi = 2 Then
-                        subc = SM.LenghtL(transElement(koukan).cx, transElement(koukan).cy, transElement(ccnt).cx, transElement(ccnt).cy)
+                        subc = SM.LengthL(transElement(koukan).cx, transElement(koukan).cy, transElement(ccnt).cx, transElement(ccnt).cy)
                         ' Each candidate is compared with the run's first arc, not with its
                         ' neighbour. With an anchor radius of 10, a candidate needs a radius
                         ' between 7 and 13 and a centre less than 5 from the anchor's centre.
@@ -771,7 +771,7 @@ Module PolyTask
             If outCnt < 2 Then
                 Exit Sub
             Else
-                subcirc = SM.LenghtL(outElement(0).cx, outElement(0).cy, outElement(outCnt - 1).cx, outElement(outCnt - 1).cy)
+                subcirc = SM.LengthL(outElement(0).cx, outElement(0).cy, outElement(outCnt - 1).cx, outElement(outCnt - 1).cy)
             End If
             If polyInfo.cl = False Then
                 Exit Sub
@@ -883,7 +883,7 @@ Module PolyTask
             If outCnt = 0 Then
                 Exit Sub
             Else
-                subc = SM.LenghtL(outElement(0).cx, outElement(0).cy, outElement(outCnt - 1).cx, outElement(outCnt - 1).cy)
+                subc = SM.LengthL(outElement(0).cx, outElement(0).cy, outElement(outCnt - 1).cx, outElement(outCnt - 1).cy)
             End If
             If polyInfo.cl = False Then
                 Exit Sub
@@ -981,7 +981,7 @@ Module PolyTask
                     dxfElem(ec).ea = 0
                     dxfElem(ec).ra = 0
                     dxfElem(ec).bu = 0
-                    dxfElem(ec).le = CC.LenghtL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
+                    dxfElem(ec).le = CC.LengthL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
                     dxfElem(ec).an = CC.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).ey)
                 Else
                     dxfElem(ec).fi = outElement(ccnt).fi
@@ -1067,7 +1067,7 @@ Module PolyTask
                     dxfElem(ec).ea = 0
                     dxfElem(ec).ra = 0
                     dxfElem(ec).bu = 0
-                    dxfElem(ec).le = CC.LenghtL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
+                    dxfElem(ec).le = CC.LengthL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
                     dxfElem(ec).an = CC.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).ey)
                 Else
                     dxfElem(ec).fi = transElement(ccnt).fi
@@ -1157,7 +1157,7 @@ Module PolyTask
                     dxfElem(ec).ea = 0
                     dxfElem(ec).ra = 0
                     dxfElem(ec).bu = 0
-                    dxfElem(ec).le = CC.LenghtL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
+                    dxfElem(ec).le = CC.LengthL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
                     dxfElem(ec).an = CC.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).sx)
                 Else
                     dxfElem(ec).fi = outElement(ccnt).fi

@@ -72,10 +72,10 @@ Module commonCalc
             Return ruberRet
         End Function
         ''' <summary>
-        ''' LenghtL　長さを求める
+        ''' LengthL　長さを求める
         ''' </summary>
         ''' <returns>長さを返す</returns>
-        Public Function LenghtL(ByVal sitenx As Double, ByVal siteny As Double, _
+        Public Function LengthL(ByVal sitenx As Double, ByVal siteny As Double, _
                                 ByVal syutenx As Double, ByVal syuteny As Double) As Double
             ' Squaring makes the order of the points irrelevant. For example, (0,0) to (3,4) gives
             ' 5.
@@ -85,7 +85,7 @@ Module commonCalc
         ''' ARCの長さを求める
         ''' </summary>
         ''' <returns>長さ</returns>
-        Public Function LenghtARC(ByVal Sikaku As Double, ByVal Syukaku As Double, ByVal Hankei As Double) As Double
+        Public Function LengthARC(ByVal Sikaku As Double, ByVal Syukaku As Double, ByVal Hankei As Double) As Double
             Select Case Sikaku
                 Case Is > Syukaku
                     ' When the start angle is above the end angle, the arc crosses angle 0, so the

@@ -212,19 +212,19 @@ Module html
 			Dim graphKind As Short
 			Dim imgPath As String
 			Dim updateTime As String
-			Dim graphLenght As String
+			Dim graphLength As String
 			Dim getID As String
 			Dim enthum As String
 			Dim strwrite As Boolean
 			Dim intwrite As Boolean
 			Dim sizewrite As Boolean
-			Dim lenghtwrite As Boolean
+			Dim lengthwrite As Boolean
 			Dim cls1 As modFile.clsFiler
 			getID = GetSetting("DXF_Retriever", "editReg", "ID")
 			strwrite = GetSetting("DXF_Retriever", "output", "namemark", True)
 			intwrite = GetSetting("DXF_Retriever", "output", "writemark", True)
 			sizewrite = GetSetting("DXF_Retriever", "output", "sizemark", True)
-			lenghtwrite = GetSetting("DXF_Retriever", "output", "sizelenght", True)
+			lengthwrite = GetSetting("DXF_Retriever", "output", "sizelenght", True)
 			cls1 = New modFile.clsFiler
 			graphKind = GetSetting("DXF_Retriever", "graph", "kind", 0)
 			Select Case graphKind
@@ -243,7 +243,7 @@ Module html
             ' Str puts a leading space before non-negative numbers, giving " 210mm * 297mm".
             sizeVar = Str(xsz) & "mm *" & Str(ysz) & "mm"
 
-			graphLenght = fileExpress(fileIndex).al & "mm"
+			graphLength = fileExpress(fileIndex).al & "mm"
 			updateTime = fileExpress(fileIndex).wt
 			al = """"
 			kancolNo = GetSetting("DXF_Retriever", "output", "colval", 10)
@@ -281,8 +281,8 @@ Module html
 			End If
 
 
-            If lenghtwrite = True And graphLenght <> "" Then
-                writeStr = writeStr & "<NOBR>要素全長 : " & graphLenght & "</NOBR>" & "<BR>"
+            If lengthwrite = True And graphLength <> "" Then
+                writeStr = writeStr & "<NOBR>要素全長 : " & graphLength & "</NOBR>" & "<BR>"
             End If
 
             writeStr = writeStr & ""

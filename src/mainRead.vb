@@ -536,7 +536,7 @@ Module mainRead
             Loop While Not cnt = (dxfLines.Length - 1)
 
             cComp = New commonCalc.clsCommonCalc
-            dxfElem(ec).le = cComp.LenghtL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
+            dxfElem(ec).le = cComp.LengthL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
             dxfElem(ec).an = cComp.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).sx)
             rLimArea = cComp.rectangSearchL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
             dxfElem(ec).bx = rLimArea.bx
@@ -645,7 +645,7 @@ Module mainRead
             dxfElem(ec).sy = zahyouY(dxfElem(ec).sa, dxfElem(ec).ra, dxfElem(ec).cy)
             dxfElem(ec).ex = zahyouX(dxfElem(ec).ea, dxfElem(ec).ra, dxfElem(ec).cx)
             dxfElem(ec).ey = zahyouY(dxfElem(ec).ea, dxfElem(ec).ra, dxfElem(ec).cy)
-            dxfElem(ec).le = cComp.LenghtARC(dxfElem(ec).sa, dxfElem(ec).ea, dxfElem(ec).ra)
+            dxfElem(ec).le = cComp.LengthARC(dxfElem(ec).sa, dxfElem(ec).ea, dxfElem(ec).ra)
             rLimArea = cComp.rectangSearchA(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra, dxfElem(ec).sa, dxfElem(ec).ea)
             dxfElem(ec).bx = rLimArea.bx
             dxfElem(ec).by = rLimArea.by
@@ -819,7 +819,7 @@ Module mainRead
             Loop While Not EOF(fileNo)
 
             cComp = New commonCalc.clsCommonCalc
-            dxfElem(ec).le = cComp.LenghtL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
+            dxfElem(ec).le = cComp.LengthL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
             dxfElem(ec).an = cComp.Khantei(dxfElem(ec).ey - dxfElem(ec).sy, dxfElem(ec).ex - dxfElem(ec).sx)
             rLimArea = cComp.rectangSearchL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
             dxfElem(ec).bx = rLimArea.bx
@@ -906,7 +906,7 @@ Module mainRead
             dxfElem(ec).sy = zahyouY(dxfElem(ec).sa, dxfElem(ec).ra, dxfElem(ec).cy)
             dxfElem(ec).ex = zahyouX(dxfElem(ec).ea, dxfElem(ec).ra, dxfElem(ec).cx)
             dxfElem(ec).ey = zahyouY(dxfElem(ec).ea, dxfElem(ec).ra, dxfElem(ec).cy)
-            dxfElem(ec).le = cComp.LenghtARC(dxfElem(ec).sa, dxfElem(ec).ea, dxfElem(ec).ra)
+            dxfElem(ec).le = cComp.LengthARC(dxfElem(ec).sa, dxfElem(ec).ea, dxfElem(ec).ra)
             rLimArea = cComp.rectangSearchA(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra, dxfElem(ec).sa, dxfElem(ec).ea)
             dxfElem(ec).bx = rLimArea.bx
             dxfElem(ec).by = rLimArea.by
