@@ -367,7 +367,7 @@ Module PolyTask
             Dim oneVirtual As threePntData
             Dim twoVirtual As threePntData
             Dim ccnt As Integer
-            Dim [conSt] As New threePoint.clsThreePoint
+            Dim threePnt As New threePoint.clsThreePoint
             Dim DX As New DxfConv.clsDxfConv
             Dim CC As New commonCalc.clsCommonCalc
             Dim vera2 As Double
@@ -414,7 +414,7 @@ Module PolyTask
                     ' The first segment has no previous vertex, so its front share starts at 0.
                     newElement(cnt).fbu = 0
 
-                    oneVirtual = [conSt].cir_3Point(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
+                    oneVirtual = threePnt.cir_3Point(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
                     vera2 = CC.LengthL(polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
                     ' The circle's bulge is shared in proportion to segment length. A bulge of
                     ' 0.2, with this segment 3 long and the next 1 long, gives 0.2*3/4 = 0.15.
@@ -429,7 +429,7 @@ Module PolyTask
                     newElement(cnt).lo = CC.LengthL(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
                     newElement(cnt).bu = 0
 
-                    oneVirtual = [conSt].cir_3Point(polyElement(ccnt - 1).X, polyElement(ccnt - 1).Y, polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
+                    oneVirtual = threePnt.cir_3Point(polyElement(ccnt - 1).X, polyElement(ccnt - 1).Y, polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
                     newElement(cnt).fbu = oneVirtual.bu * newElement(cnt).lo / (newElement(cnt).lo + newElement(cnt - 1).lo)
                     ' The last segment has no next vertex, so its back share stays 0 unless the
                     ' closing logic below fills it.
@@ -444,10 +444,10 @@ Module PolyTask
                     newElement(cnt).lo = CC.LengthL(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
                     newElement(cnt).bu = 0
 
-                    oneVirtual = [conSt].cir_3Point(polyElement(ccnt - 1).X, polyElement(ccnt - 1).Y, polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
+                    oneVirtual = threePnt.cir_3Point(polyElement(ccnt - 1).X, polyElement(ccnt - 1).Y, polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y)
                     newElement(cnt).fbu = oneVirtual.bu * newElement(cnt).lo / (newElement(cnt).lo + newElement(cnt - 1).lo)
 
-                    twoVirtual = [conSt].cir_3Point(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
+                    twoVirtual = threePnt.cir_3Point(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
                     vera2 = CC.LengthL(polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt + 2).X, polyElement(ccnt + 2).Y)
                     newElement(cnt).bbu = twoVirtual.bu * newElement(cnt).lo / (newElement(cnt).lo + vera2)
                     newElement(cnt).an = twoVirtual.va
@@ -471,7 +471,7 @@ Module PolyTask
                 newElement(cnt).ey = polyElement(0).Y
                 newElement(cnt).lo = CC.LengthL(polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y, polyElement(0).X, polyElement(0).Y)
                 newElement(cnt).bu = 0
-                oneVirtual = [conSt].cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y, polyElement(0).X, polyElement(0).Y)
+                oneVirtual = threePnt.cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y, polyElement(0).X, polyElement(0).Y)
                 vera2 = CC.LengthL(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y)
                 newElement(cnt).fbu = oneVirtual.bu * newElement(cnt).lo / (newElement(cnt).lo + newElement(cnt - 1).lo)
                 ' The closing segment and the old last segment share the circle through the last
@@ -481,7 +481,7 @@ Module PolyTask
                 ' The circle through the last vertex, the first and the second links the closing
                 ' segment to the first segment, so both ends of a closed outline get two-sided
                 ' estimates.
-                oneVirtual = [conSt].cir_3Point(polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y, polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
+                oneVirtual = threePnt.cir_3Point(polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y, polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(cnt).bbu = oneVirtual.bu * newElement(cnt).lo / (newElement(cnt).lo + newElement(0).lo)
                 newElement(0).fbu = oneVirtual.bu * newElement(0).lo / (newElement(0).lo + newElement(cnt).lo)
                 cnt = cnt + 1
@@ -490,13 +490,13 @@ Module PolyTask
                 ' When the end vertex repeats the first one, the circle through the second-to-last
                 ' vertex, the first and the second joins the first and last segments across the
                 ' seam.
-                oneVirtual = [conSt].cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
+                oneVirtual = threePnt.cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(0).fbu = oneVirtual.bu * newElement(0).lo / (newElement(0).lo + newElement(cnt - 1).lo)
                 vera1 = CC.LengthL(polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(cnt - 1).bbu = oneVirtual.bu * newElement(cnt - 1).lo / (newElement(cnt - 1).lo + newElement(0).lo)
             ElseIf Not polyInfo.cl And polyElement(0).X = polyElement(vercnt - 1).X And _
             Not polyInfo.cl And polyElement(0).Y = polyElement(vercnt - 1).Y Then
-                oneVirtual = [conSt].cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
+                oneVirtual = threePnt.cir_3Point(polyElement(vercnt - 2).X, polyElement(vercnt - 2).Y, polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(0).fbu = oneVirtual.bu * newElement(0).lo / (newElement(0).lo + newElement(cnt - 1).lo)
                 vera1 = CC.LengthL(polyElement(0).X, polyElement(0).Y, polyElement(1).X, polyElement(1).Y)
                 newElement(cnt - 1).bbu = oneVirtual.bu * newElement(cnt - 1).lo / (newElement(cnt - 1).lo + newElement(0).lo)
@@ -759,7 +759,7 @@ Module PolyTask
             Dim vCircum As Double
 
             Dim SM As New commonCalc.clsCommonCalc
-            Dim [conSt] As New threePoint.clsThreePoint
+            Dim threePnt As New threePoint.clsThreePoint
             Dim subcirc As Double
             Dim concenChk As Double
             Dim pointWk As Module1.pointData
@@ -818,21 +818,21 @@ Module PolyTask
                     pointIndex(3).y = outElement(0).sy
 
                     Dim ccnt As Integer
-                    Dim eData As Integer = 6
-                    Dim buwf2 As Double = pointIndex(1).le
-                    Dim cony As Integer = 1
+                    Dim pointCount As Integer = 6
+                    Dim minLe As Double = pointIndex(1).le
+                    Dim minIndex As Integer = 1
                     ' Only indexes 1 to 4 are searched, so the chosen point is never one of the
                     ' new arc's own ends, and ties keep the lower index. With ci 4 for the last
                     ' element and 6 for the first, the le values are 3, 1, 1, 2, so index 2, the
                     ' join point, is picked.
-                    For ccnt = 1 To eData - 2
-                        If buwf2 > pointIndex(ccnt).le Then
-                            buwf2 = pointIndex(ccnt).le
-                            cony = ccnt
+                    For ccnt = 1 To pointCount - 2
+                        If minLe > pointIndex(ccnt).le Then
+                            minLe = pointIndex(ccnt).le
+                            minIndex = ccnt
                         End If
                     Next
                     halfCircum = avCircum / 2
-                    oneVirtualArc = [conSt].cir_3Point(pointIndex(0).x, pointIndex(0).y, pointIndex(cony).x, pointIndex(cony).y, pointIndex(5).x, pointIndex(5).y)
+                    oneVirtualArc = threePnt.cir_3Point(pointIndex(0).x, pointIndex(0).y, pointIndex(minIndex).x, pointIndex(minIndex).y, pointIndex(5).x, pointIndex(5).y)
                     outElement(0).fi = 2
                     outElement(0).la = outElement(0).la
                     outElement(0).va = 0
@@ -868,7 +868,7 @@ Module PolyTask
             Dim vCircum As Double
 
             Dim SM As New commonCalc.clsCommonCalc
-            Dim [conSt] As New threePoint.clsThreePoint
+            Dim threePnt As New threePoint.clsThreePoint
             Dim supportVal() As pointInfo
             Dim threeVirtual As threePntData
             Dim pointWk As Module1.pointData
@@ -925,17 +925,17 @@ Module PolyTask
                     supportVal(3).x = outElement(0).sx
                     supportVal(3).y = outElement(0).sy
 
-                    Dim eData As Integer = 6
-                    Dim buwf2 As Double = supportVal(1).le
-                    Dim cony As Integer = 1
-                    For ccnt = 1 To eData - 2
-                        If buwf2 > supportVal(ccnt).le Then
-                            buwf2 = buwf2 = supportVal(ccnt).le
-                            cony = ccnt
+                    Dim pointCount As Integer = 6
+                    Dim minLe As Double = supportVal(1).le
+                    Dim minIndex As Integer = 1
+                    For ccnt = 1 To pointCount - 2
+                        If minLe > supportVal(ccnt).le Then
+                            minLe = minLe = supportVal(ccnt).le
+                            minIndex = ccnt
                         End If
                     Next
                     halfCircum = avCircum / 2
-                    [conSt].cir_3Point(supportVal(0).x, supportVal(0).y, supportVal(cony).x, supportVal(cony).y, supportVal(5).x, supportVal(5).y)
+                    threePnt.cir_3Point(supportVal(0).x, supportVal(0).y, supportVal(minIndex).x, supportVal(minIndex).y, supportVal(5).x, supportVal(5).y)
                     outElement(0).fi = 1
                     outElement(0).la = outElement(0).la
                     outElement(0).va = 0
@@ -1236,7 +1236,7 @@ Module PolyTask
             'polyline to line and arc
             Dim ccnt As Integer
             Dim dataCir As threePntData
-            Dim bos As New DxfConv.clsDxfConv
+            Dim DX As New DxfConv.clsDxfConv
             For ccnt = 0 To vercnt - 2
                 If polyElement(ccnt).bu = 0 Then
                     outElement(cnt).fi = 1
@@ -1257,7 +1257,7 @@ Module PolyTask
                     outElement(cnt).ey = 0
                     ' The bulge belongs to the segment's first vertex, as in the DXF vertex
                     ' record.
-                    dataCir = bos.getArc(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt).bu)
+                    dataCir = DX.getArc(polyElement(ccnt).X, polyElement(ccnt).Y, polyElement(ccnt + 1).X, polyElement(ccnt + 1).Y, polyElement(ccnt).bu)
                     outElement(cnt).cx = dataCir.cx
                     outElement(cnt).cy = dataCir.cy
                     outElement(cnt).sa = dataCir.sa
@@ -1297,7 +1297,7 @@ Module PolyTask
                     outElement(cnt).sy = 0
                     outElement(cnt).ex = 0
                     outElement(cnt).ey = 0
-                    dataCir = bos.getArc(polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y, polyElement(0).X, polyElement(0).Y, polyElement(vercnt - 1).bu)
+                    dataCir = DX.getArc(polyElement(vercnt - 1).X, polyElement(vercnt - 1).Y, polyElement(0).X, polyElement(0).Y, polyElement(vercnt - 1).bu)
                     outElement(cnt).cx = dataCir.cx
                     outElement(cnt).cy = dataCir.cy
                     outElement(cnt).sa = dataCir.sa
@@ -1356,7 +1356,7 @@ Module PolyTask
             Dim avCircum As Double
             Dim midPointWk As Module1.pointData
             Dim subc As Double
-            Dim [conSt] As New threePoint.clsThreePoint
+            Dim threePnt As New threePoint.clsThreePoint
             Dim Cal As New commonCalc.clsCommonCalc
             ' Callers pass the first index outside the run. Three points are stored per element.
             ReDim perXY(3 * (s_Point - f_Point))
@@ -1387,26 +1387,26 @@ Module PolyTask
                 perXY(o).y = transElement(pointcnt).ey
                 o = o + 1
             Next
-            Dim buwf2 As Double = perXY(1).le
-            Dim cony As Integer = 1
+            Dim minLe As Double = perXY(1).le
+            Dim minIndex As Integer = 1
             ' The first and last indexes are the new arc's own end points, so the search starts
             ' from index 1 and stops one short. In the example above index 2 wins with le 1, since
             ' ties keep the earlier point.
             For pointcnt = 2 To o - 2
-                If buwf2 > perXY(pointcnt).le Then
-                    buwf2 = perXY(pointcnt).le
-                    cony = pointcnt
+                If minLe > perXY(pointcnt).le Then
+                    minLe = perXY(pointcnt).le
+                    minIndex = pointcnt
                 End If
             Next
             avCircum = sumCircum / 2
             ' The arc passes exactly through the run's outer end points and the chosen middle
             ' point. The radii of the merged elements only decide which elements join the run, not
             ' the fitted radius.
-            threeVirtualWk = [conSt].cir_3Point(transElement(f_Point).sx, transElement(f_Point).sy, perXY(cony).x, perXY(cony).y, transElement(s_Point - 1).ex, transElement(s_Point - 1).ey)
+            threeVirtualWk = threePnt.cir_3Point(transElement(f_Point).sx, transElement(f_Point).sy, perXY(minIndex).x, perXY(minIndex).y, transElement(s_Point - 1).ex, transElement(s_Point - 1).ey)
             ' A run that ends where it starts is the whole circle, through its start, its first
             ' element's end and its middle point, from the start all the way round.
             If transElement(f_Point).sx = transElement(s_Point - 1).ex And transElement(f_Point).sy = transElement(s_Point - 1).ey Then
-                threeVirtualWk = [conSt].cir_3Point(transElement(f_Point).sx, transElement(f_Point).sy, perXY(2).x, perXY(2).y, perXY(cony).x, perXY(cony).y)
+                threeVirtualWk = threePnt.cir_3Point(transElement(f_Point).sx, transElement(f_Point).sy, perXY(2).x, perXY(2).y, perXY(minIndex).x, perXY(minIndex).y)
                 threeVirtualWk.sa = Math.Atan2(transElement(f_Point).sy - threeVirtualWk.cy, transElement(f_Point).sx - threeVirtualWk.cx)
                 threeVirtualWk.ea = threeVirtualWk.sa + 2 * pi
             End If
@@ -1559,17 +1559,17 @@ Module PolyTask
                 perXY(o).y = outElement(pointcnt).ey
                 o = o + 1
             Next
-            Dim buwf2 As Double = perXY(1).le
-            Dim cony As Integer = 1
+            Dim minLe As Double = perXY(1).le
+            Dim minIndex As Integer = 1
             For pointcnt = 2 To o - 2
-                If buwf2 > perXY(pointcnt).le Then
-                    buwf2 = perXY(pointcnt).le
-                    cony = pointcnt
+                If minLe > perXY(pointcnt).le Then
+                    minLe = perXY(pointcnt).le
+                    minIndex = pointcnt
                 End If
             Next
             avCircum = sumCircum / 2
-            Dim [conSt] As New threePoint.clsThreePoint
-            threeVirtualWk = [conSt].cir_3Point(outElement(f_Point).sx, outElement(f_Point).sy, perXY(cony).x, perXY(cony).y, outElement(s_Point - 1).ex, outElement(s_Point - 1).ey)
+            Dim threePnt As New threePoint.clsThreePoint
+            threeVirtualWk = threePnt.cir_3Point(outElement(f_Point).sx, outElement(f_Point).sy, perXY(minIndex).x, perXY(minIndex).y, outElement(s_Point - 1).ex, outElement(s_Point - 1).ey)
             ' A positive bulge keeps the run's start-to-end direction. Otherwise start and end are
             ' swapped, so the stored arc runs the other way.
             If outElement(pointCounter).bu > 0 Then
